@@ -1,0 +1,474 @@
+Imports System.Drawing
+Imports System.Data.SqlClient
+Imports System.Web
+Imports System.Web.UI
+Imports System.Web.UI.HtmlControls
+Imports System.Web.UI.WebControls
+
+Namespace ASP
+    Public Class details_aspx
+        Inherits Global.Details
+        Implements System.Web.IHttpHandler
+
+        Private Shared __initialized As Boolean
+        Private Shared __stringResource As Object
+        Private Shared __fileDependencies As Object
+
+        Public Sub New()
+            Me.AppRelativeVirtualPath = "~/Details.aspx"
+            ' These shared fields are filled once, on the first construction in the application
+            ' domain. Every later instance reuses the same resource and dependency objects.
+            If Not __initialized Then
+                __stringResource = Me.ReadStringResource()
+                ' The VB bound is the upper index, so this array holds two entries: the page and
+                ' its code file.
+                Dim dependencies(1) As String
+                dependencies(0) = "~/Details.aspx"
+                dependencies(1) = "~/Details.aspx.vb"
+                __fileDependencies = GetWrappedFileDependencies(dependencies)
+                __initialized = True
+            End If
+        End Sub
+
+        Protected Overrides ReadOnly Property SupportAutoEvents As Boolean
+            Get
+                ' False means handlers such as Page_Load are not wired up by name. Each handler
+                ' has to be attached explicitly, or it never runs.
+                Return False
+            End Get
+        End Property
+
+        Private Function __BuildControl__control3() As HtmlTitle
+            Dim title As New HtmlTitle()
+            Dim parser As IParserAccessor = title
+            parser.AddParsedSubObject(New LiteralControl("Computer Reporter - View Details"))
+            Return title
+        End Function
+
+        Private Function __BuildControl__control2() As HtmlHead
+            Dim head As New HtmlHead("head")
+            Dim title As HtmlTitle = __BuildControl__control3()
+            Dim parser As IParserAccessor = head
+            parser.AddParsedSubObject(title)
+            ' The arguments locate a block of static markup inside the string resource read in the
+            ' constructor. They only hold while that resource is unchanged. The same applies to
+            ' every CreateResourceBasedLiteralControl call.
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(11928, 340, True))
+            Return head
+        End Function
+
+        Private Function __BuildControllblTitle() As Label
+            Dim ctrl As New Label()
+            ' Assigning the field first lets the page code reach this exact instance. The same
+            ' holds for every control field assigned in these builders.
+            lblTitle = ctrl
+            ' The skin is applied before the explicit settings below, so those settings win over
+            ' any skin value. The same order holds for every control built here.
+            ctrl.ApplyStyleSheetSkin(Me)
+            ctrl.ID = "lblTitle"
+            ctrl.Font.Bold = True
+            ctrl.Font.Size = FontUnit.Large
+            ctrl.Width = New Unit(464.0R, UnitType.Pixel)
+            Return ctrl
+        End Function
+
+        Private Function __BuildControllblMonth() As Label
+            Dim ctrl As New Label()
+            lblMonth = ctrl
+            ctrl.ApplyStyleSheetSkin(Me)
+            ctrl.ID = "lblMonth"
+            ctrl.Font.Bold = True
+            ctrl.Font.Size = FontUnit.Large
+            Return ctrl
+        End Function
+
+        Private Function __BuildControllblYear() As Label
+            Dim ctrl As New Label()
+            lblYear = ctrl
+            ctrl.ApplyStyleSheetSkin(Me)
+            ctrl.ID = "lblYear"
+            ctrl.Font.Bold = True
+            ctrl.Font.Size = FontUnit.Large
+            Return ctrl
+        End Function
+
+        Private Sub __BuildControl__control4(ByVal __ctrl As TableItemStyle)
+            __ctrl.BackColor = Color.SteelBlue
+            __ctrl.Font.Bold = True
+            __ctrl.ForeColor = Color.White
+        End Sub
+
+        Private Function __BuildControllistHardware() As DetailsView
+            Dim ctrl As New DetailsView()
+            listHardware = ctrl
+            ctrl.ApplyStyleSheetSkin(Me)
+            ctrl.ID = "listHardware"
+            ctrl.Font.Size = FontUnit.Smaller
+            ctrl.Height = New Unit(50.0R, UnitType.Pixel)
+            ' Only the field header cells get the blue style; the data rows keep their default
+            ' look.
+            __BuildControl__control4(ctrl.FieldHeaderStyle)
+            Return ctrl
+        End Function
+
+        Private Sub __BuildControl__control5(ByVal __ctrl As TableItemStyle)
+            __ctrl.BackColor = Color.SteelBlue
+            __ctrl.ForeColor = Color.White
+        End Sub
+
+        Private Sub __BuildControl__control6(ByVal __ctrl As TableItemStyle)
+            __ctrl.BorderStyle = BorderStyle.Solid
+        End Sub
+
+        Private Sub __BuildControl__control7(ByVal __ctrl As TableItemStyle)
+            __ctrl.Wrap = False
+        End Sub
+
+        Private Function __BuildControlgridSoft() As GridView
+            Dim ctrl As New GridView()
+            gridSoft = ctrl
+            ctrl.ApplyStyleSheetSkin(Me)
+            ctrl.ID = "gridSoft"
+            ctrl.BorderStyle = BorderStyle.Solid
+            ctrl.BorderWidth = New Unit(1.0R, UnitType.Pixel)
+            ctrl.CaptionAlign = TableCaptionAlign.Top
+            ctrl.CellPadding = 1
+            ctrl.Font.Size = FontUnit.Smaller
+            __BuildControl__control5(ctrl.HeaderStyle)
+            __BuildControl__control6(ctrl.AlternatingRowStyle)
+            __BuildControl__control7(ctrl.RowStyle)
+            Return ctrl
+        End Function
+
+        Private Function __BuildControl__control9() As BoundField
+            Dim field As New BoundField()
+            field.DataField = "CpuID"
+            Return field
+        End Function
+
+        Private Sub __BuildControl__control8(ByVal __ctrl As DataControlFieldCollection)
+            Dim field As BoundField = __BuildControl__control9()
+            __ctrl.Add(field)
+        End Sub
+
+        Private Sub __BuildControl__control10(ByVal __ctrl As TableItemStyle)
+            __ctrl.Wrap = False
+        End Sub
+
+        Private Sub __BuildControl__control11(ByVal __ctrl As TableItemStyle)
+            __ctrl.BackColor = Color.SteelBlue
+            __ctrl.ForeColor = Color.White
+        End Sub
+
+        Private Sub __BuildControl__control12(ByVal __ctrl As TableItemStyle)
+            __ctrl.BorderStyle = BorderStyle.Solid
+        End Sub
+
+        Private Function __BuildControlgridMonthCheck() As GridView
+            Dim ctrl As New GridView()
+            gridMonthCheck = ctrl
+            ctrl.ApplyStyleSheetSkin(Me)
+            ctrl.ID = "gridMonthCheck"
+            ctrl.BorderStyle = BorderStyle.Solid
+            ctrl.BorderWidth = New Unit(1.0R, UnitType.Pixel)
+            ctrl.CaptionAlign = TableCaptionAlign.Top
+            ctrl.CellPadding = 1
+            ctrl.Font.Size = FontUnit.Smaller
+            ' Automatic columns are turned off, so only the columns added below are shown.
+            ctrl.AutoGenerateColumns = False
+            ' This grid has only the CpuID column and stays hidden unless page code shows it. Any
+            ' data bound to it must contain a CpuID field, or binding throws.
+            ctrl.Visible = False
+            __BuildControl__control8(ctrl.Columns)
+            __BuildControl__control10(ctrl.RowStyle)
+            __BuildControl__control11(ctrl.HeaderStyle)
+            __BuildControl__control12(ctrl.AlternatingRowStyle)
+            Return ctrl
+        End Function
+
+        Private Function __BuildControllnkAllowUpdate() As LinkButton
+            Dim ctrl As New LinkButton()
+            lnkAllowUpdate = ctrl
+            ctrl.ApplyStyleSheetSkin(Me)
+            ctrl.ID = "lnkAllowUpdate"
+            Dim parser As IParserAccessor = ctrl
+            parser.AddParsedSubObject(New LiteralControl("Allow Update Now"))
+            Return ctrl
+        End Function
+
+        Private Function __BuildControldivAllowUpdate() As HtmlGenericControl
+            Dim ctrl As New HtmlGenericControl("div")
+            divAllowUpdate = ctrl
+            ctrl.ID = "divAllowUpdate"
+            ' The block, including its link, is hidden until page code sets Visible. Hidden
+            ' controls do not render, so the link cannot be clicked until then.
+            ctrl.Visible = False
+            Dim link As LinkButton
+            Dim parser As IParserAccessor = ctrl
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(12268, 1585, True))
+            link = __BuildControllnkAllowUpdate()
+            parser.AddParsedSubObject(link)
+            ' These closing tags end a table opened in the resource markup added before the link.
+            ' Edit the two together, or the page markup is left unbalanced.
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                    </span>" & vbCrLf & "                                  </td>" & vbCrLf & "                                </tr>" & vbCrLf & "                              </table>" & vbCrLf & "                             "))
+            Return ctrl
+        End Function
+
+        Private Function __BuildControllnkSaveRecord() As LinkButton
+            Dim ctrl As New LinkButton()
+            lnkSaveRecord = ctrl
+            ctrl.ApplyStyleSheetSkin(Me)
+            ctrl.ID = "lnkSaveRecord"
+            Dim parser As IParserAccessor = ctrl
+            parser.AddParsedSubObject(New LiteralControl("Save Record?"))
+            Return ctrl
+        End Function
+
+        Private Function __BuildControldivSetUpate() As HtmlGenericControl
+            Dim ctrl As New HtmlGenericControl("div")
+            divSetUpate = ctrl
+            ctrl.ID = "divSetUpate"
+            ' Hidden by default, like divAllowUpdate. The Save Record link appears only when page
+            ' code shows this block.
+            ctrl.Visible = False
+            Dim link As LinkButton
+            Dim parser As IParserAccessor = ctrl
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(13853, 1594, True))
+            link = __BuildControllnkSaveRecord()
+            parser.AddParsedSubObject(link)
+            ' Like the allow-update block, these tags close the table opened in the resource
+            ' markup before the Save Record link.
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                    </span>" & vbCrLf & "                                  </td>" & vbCrLf & "                                </tr>" & vbCrLf & "                              </table>" & vbCrLf & "                             "))
+            Return ctrl
+        End Function
+
+        Private Function __BuildControlView1() As View
+            Dim ctrl As New View()
+            View1 = ctrl
+            ctrl.ID = "View1"
+            Dim hardware As DetailsView
+            Dim soft As GridView, monthCheck As GridView
+            Dim allowUpdate As HtmlGenericControl, setUpdate As HtmlGenericControl
+            Dim parser As IParserAccessor = ctrl
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(15447, 274, True))
+            hardware = __BuildControllistHardware()
+            parser.AddParsedSubObject(hardware)
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(15721, 283, True))
+            soft = __BuildControlgridSoft()
+            parser.AddParsedSubObject(soft)
+            ' Nothing sits between the software grid and the monthly check-in grid except
+            ' whitespace, so the two render next to each other.
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                " & vbCrLf & "                                "))
+            monthCheck = __BuildControlgridMonthCheck()
+            parser.AddParsedSubObject(monthCheck)
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(16004, 307, True))
+            allowUpdate = __BuildControldivAllowUpdate()
+            parser.AddParsedSubObject(allowUpdate)
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                             " & vbCrLf & "                             " & vbCrLf & "                         " & vbCrLf & "                              "))
+            setUpdate = __BuildControldivSetUpate()
+            parser.AddParsedSubObject(setUpdate)
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                             " & vbCrLf & "                             " & vbCrLf & "                          </td>" & vbCrLf & "                      </tr>" & vbCrLf & "                    </table>" & vbCrLf & "                "))
+            Return ctrl
+        End Function
+
+        Private Sub __BuildControl__control13(ByVal __ctrl As TableItemStyle)
+            __ctrl.BackColor = Color.SteelBlue
+            __ctrl.ForeColor = Color.White
+        End Sub
+
+        Private Sub __BuildControl__control14(ByVal __ctrl As TableItemStyle)
+            __ctrl.BorderStyle = BorderStyle.Solid
+            __ctrl.BackColor = Color.LightSteelBlue
+        End Sub
+
+        Private Sub __BuildControl__control15(ByVal __ctrl As TableItemStyle)
+            __ctrl.HorizontalAlign = HorizontalAlign.Center
+            __ctrl.Wrap = False
+        End Sub
+
+        Private Function __BuildControl__control17() As CommandField
+            Dim field As New CommandField()
+            field.HeaderText = "View Details"
+            field.ShowSelectButton = True
+            field.SelectText = "View"
+            Return field
+        End Function
+
+        Private Function __BuildControl__control18() As BoundField
+            Dim field As New BoundField()
+            ' The bound data must expose ComputerName, Username and Date, or the BoundFields throw
+            ' during binding.
+            field.DataField = "ComputerName"
+            field.HeaderText = "Computer"
+            Return field
+        End Function
+
+        Private Function __BuildControl__control19() As BoundField
+            Dim field As New BoundField()
+            field.DataField = "Username"
+            field.HeaderText = "Last Logged On"
+            Return field
+        End Function
+
+        Private Function __BuildControl__control20() As BoundField
+            Dim field As New BoundField()
+            field.DataField = "Date"
+            field.HeaderText = "Check-in Time"
+            Return field
+        End Function
+
+        ''' <summary>
+        ''' The columns are added in this order: View button, computer, user, check-in time. Code
+        ''' that reads cells by index depends on that order.
+        ''' </summary>
+        Private Sub __BuildControl__control16(ByVal __ctrl As DataControlFieldCollection)
+            Dim viewField As CommandField = __BuildControl__control17()
+            __ctrl.Add(viewField)
+            Dim computerField As BoundField = __BuildControl__control18()
+            __ctrl.Add(computerField)
+            Dim userField As BoundField = __BuildControl__control19()
+            __ctrl.Add(userField)
+            Dim dateField As BoundField = __BuildControl__control20()
+            __ctrl.Add(dateField)
+        End Sub
+
+        Private Function __BuildControlgridSoftList() As GridView
+            Dim ctrl As New GridView()
+            gridSoftList = ctrl
+            ctrl.ApplyStyleSheetSkin(Me)
+            ctrl.ID = "gridSoftList"
+            ctrl.BorderStyle = BorderStyle.Solid
+            ctrl.BorderWidth = New Unit(1.0R, UnitType.Pixel)
+            ctrl.CaptionAlign = TableCaptionAlign.Top
+            ctrl.CellPadding = 1
+            ctrl.Font.Size = FontUnit.Smaller
+            ctrl.HorizontalAlign = HorizontalAlign.Center
+            ctrl.AutoGenerateColumns = False
+            Dim keyNames(0) As String
+            ' Every row bound to this grid must carry an ID column, or binding throws. The key is
+            ' stored per row so the selected computer can be looked up by ID.
+            keyNames(0) = "ID"
+            ctrl.DataKeyNames = keyNames
+            ' With sorting on and no data source control, page code must handle the Sorting event.
+            ' Otherwise the GridView throws when a header is clicked.
+            ctrl.AllowSorting = True
+            __BuildControl__control13(ctrl.HeaderStyle)
+            __BuildControl__control14(ctrl.AlternatingRowStyle)
+            __BuildControl__control15(ctrl.RowStyle)
+            __BuildControl__control16(ctrl.Columns)
+            Return ctrl
+        End Function
+
+        Private Function __BuildControlView2() As View
+            Dim ctrl As New View()
+            View2 = ctrl
+            ctrl.ID = "View2"
+            Dim softList As GridView
+            Dim parser As IParserAccessor = ctrl
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "           " & vbCrLf & "                    <table>                        " & vbCrLf & "                        <tr>" & vbCrLf & "                            <td>" & vbCrLf & "                                "))
+            softList = __BuildControlgridSoftList()
+            parser.AddParsedSubObject(softList)
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                            </td>" & vbCrLf & "                        </tr>                                    " & vbCrLf & "                      </table>" & vbCrLf & "                     " & vbCrLf & "               "))
+            Return ctrl
+        End Function
+
+        ''' <summary>
+        ''' View1 is index 0 and View2 is index 1 for ActiveViewIndex. Until page code sets an
+        ''' index, the MultiView renders neither view.
+        ''' </summary>
+        Private Function __BuildControlMultiView1() As MultiView
+            Dim ctrl As New MultiView()
+            MultiView1 = ctrl
+            ctrl.ID = "MultiView1"
+            Dim firstView As View, secondView As View
+            Dim parser As IParserAccessor = ctrl
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                "))
+            firstView = __BuildControlView1()
+            parser.AddParsedSubObject(firstView)
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                "))
+            secondView = __BuildControlView2()
+            parser.AddParsedSubObject(secondView)
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "           "))
+            Return ctrl
+        End Function
+
+        Private Function __BuildControlgridAppSettings() As GridView
+            Dim ctrl As New GridView()
+            gridAppSettings = ctrl
+            ctrl.ApplyStyleSheetSkin(Me)
+            ctrl.ID = "gridAppSettings"
+            ' This grid is never shown by default and has no columns set, so it generates columns
+            ' from whatever it is bound to.
+            ctrl.Visible = False
+            Return ctrl
+        End Function
+
+        Private Function __BuildControlform1() As HtmlForm
+            Dim ctrl As New HtmlForm()
+            form1 = ctrl
+            ctrl.ID = "form1"
+            Dim title As Label, month As Label, year As Label
+            Dim views As MultiView
+            Dim appSettings As GridView
+            Dim parser As IParserAccessor = ctrl
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(16311, 1112, True))
+            title = __BuildControllblTitle()
+            parser.AddParsedSubObject(title)
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                </td>" & vbCrLf & "                <td align=""right"">" & vbCrLf & "                  "))
+            month = __BuildControllblMonth()
+            parser.AddParsedSubObject(month)
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                  "))
+            year = __BuildControllblYear()
+            parser.AddParsedSubObject(year)
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                </td>" & vbCrLf & "              </tr>" & vbCrLf & "            </table>" & vbCrLf & "            <br />" & vbCrLf & "            "))
+            views = __BuildControlMultiView1()
+            parser.AddParsedSubObject(views)
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "           <br /><br />" & vbCrLf & vbCrLf & " " & vbCrLf & " " & vbCrLf & vbCrLf & "        </td>" & vbCrLf & "        <td>&nbsp;</td>" & vbCrLf & "      </tr>" & vbCrLf & "    </table>" & vbCrLf & "    "))
+            appSettings = __BuildControlgridAppSettings()
+            parser.AddParsedSubObject(appSettings)
+            parser.AddParsedSubObject(New LiteralControl("    " & vbCrLf & "    </div>" & vbCrLf & "    "))
+            Return ctrl
+        End Function
+
+        Private Sub __BuildControlTree(ByVal __ctrl As details_aspx)
+            ' The culture is set before any control is created, so culture-dependent formatting
+            ' uses it from the start.
+            InitializeCulture()
+            Dim head As HtmlHead
+            Dim form As HtmlForm
+            Dim parser As IParserAccessor = __ctrl
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"" >" & vbCrLf))
+            head = __BuildControl__control2()
+            parser.AddParsedSubObject(head)
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    "))
+            form = __BuildControlform1()
+            parser.AddParsedSubObject(form)
+            parser.AddParsedSubObject(New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))
+        End Sub
+
+        Protected Overrides Sub FrameworkInitialize()
+            MyBase.FrameworkInitialize()
+            ' The string resource pointer must be set before the control tree is built, because
+            ' every resource-based literal in the tree reads its markup through this pointer.
+            Me.SetStringResourcePointer(__stringResource, 0)
+            __BuildControlTree(Me)
+            ' The page and its code file are registered as dependencies, so a change to either is
+            ' detected.
+            AddWrappedFileDependencies(__fileDependencies)
+            ' Request validation is switched on here. The form, query string and cookies are
+            ' checked when each is first read, so page code that reads them can throw
+            ' HttpRequestValidationException on markup-like input.
+            Request.ValidateInput()
+        End Sub
+
+        Public Overrides Function GetTypeHashCode() As Integer
+            ' This fixed value is checked when view state is validated. Changing it makes view
+            ' state from pages already rendered fail to load on postback.
+            Return -1867018483
+        End Function
+
+        Public Overrides Sub ProcessRequest(ByVal context As System.Web.HttpContext)
+            MyBase.ProcessRequest(context)
+        End Sub
+    End Class
+End Namespace
