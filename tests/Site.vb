@@ -132,6 +132,12 @@ Public Class Site
         Return If(m.Success, WebUtility.HtmlDecode(m.Groups(1).Value), Nothing)
     End Function
 
+    ''' <summary>The texts of the cells of the grid or table with this id.</summary>
+    Public Shared Function Cells(ByVal page As String, ByVal id As String) As String()
+        Dim table = Regex.Match(page, "id=""" & id & """.*?</table>", RegexOptions.Singleline).Value
+        Return Regex.Matches(table, "<t[dh][^>]*>([^<]*)</t[dh]>").Select(Function(m) WebUtility.HtmlDecode(m.Groups(1).Value).Trim()).ToArray()
+    End Function
+
     ''' <summary>Posts page's form back as __doPostBack(target, argument) does.</summary>
     Public Function PostBack(ByVal url As String, ByVal page As String, ByVal target As String, Optional ByVal argument As String = "",
                              Optional ByVal changes As Dictionary(Of String, String) = Nothing) As HttpResponseMessage

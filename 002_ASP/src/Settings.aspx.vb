@@ -33,8 +33,8 @@ Partial Public Class Settings
 
         txtLicenseKey.Style("Font-Size") = "x-small"
         ' The _Settings table needs at least one row. Cell indexes follow the column order of
-        ' select *.
-        txtLicenseKey.Text = gridAppSettings.Rows(0).Cells(1).Text
+        ' select *. A cell with no value holds &nbsp;.
+        txtLicenseKey.Text = Replace(gridAppSettings.Rows(0).Cells(1).Text, "&nbsp;", "")
 
         Dim VActive As Integer = 0
         MultiView1.ActiveViewIndex = VActive
