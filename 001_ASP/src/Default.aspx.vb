@@ -72,13 +72,39 @@ Partial Public Class _Default
     End Sub
 
 #Region "Top Computer Reports"
+    ' Joins each computer's record of the month (a) to its record of the month before (b).
+    Const monthBefore As String = "[a].[iMonth] = ? and [a].[iYear] = ? and [b].[ComputerName] = [a].[ComputerName] and [b].[iYear] * 12 + [b].[iMonth] = [a].[iYear] * 12 + [a].[iMonth] - 1"
+
     Sub compareComputers()
+        Response.Redirect("CompareComputers.aspx")
     End Sub
     Sub hardwareChanges()
+        Dim sqlstr, sqlcmp, dispColArray, dispFullColArray As String
+        Dim cols() As String = Split("Manufacturer,Model,BiosSerial,OS,SP,CpuSpeed,Memory,ctotal", ",")
+        Dim colNames() As String = Split("Manufacturer,Model,Bios Serial,Operating System,Service Pack,Cpu (Mhz),RAM (Mbs),Total(Gb)", ",")
+        Dim a As Integer
+        'GET SELECTION STRING: each field before and after, where any of them differs
+        sqlstr = "select [a].[ID], [a].[iMonth], [a].[iYear], [a].[ComputerName] as [ComputerName]"
+        sqlcmp = "1 = 0"
+        dispColArray = "ComputerName,"
+        dispFullColArray = "Computer,"
+        For a = 0 To UBound(cols)
+            sqlstr = sqlstr & ", [b].[" & cols(a) & "] as [Old" & cols(a) & "], [a].[" & cols(a) & "] as [" & cols(a) & "]"
+            sqlcmp = sqlcmp & " or [b].[" & cols(a) & "] <> [a].[" & cols(a) & "]"
+            dispColArray = dispColArray & "Old" & cols(a) & "," & cols(a) & ","
+            dispFullColArray = dispFullColArray & colNames(a) & " Before," & colNames(a) & " After,"
+        Next
+        singleGrid(sqlstr & " from [Hardware] as [a], [Hardware] as [b] where " & monthBefore & " and (" & sqlcmp & ")", dispColArray, dispFullColArray)
     End Sub
     Sub softwareChanges()
+        'GET SELECTION STRING: software on only one of the two records (x), added if it is on the month's
+        singleGrid("select distinct [a].[ID], [a].[iMonth], [a].[iYear], [a].[ComputerName] as [ComputerName], [x].[AppName], iif([x].[CpuID] = [a].[ID], 'Added', 'Removed') as [Change]" &
+            " from [Hardware] as [a], [Hardware] as [b], [Applications] as [x] where " & monthBefore & " and ([x].[CpuID] = [a].[ID] or [x].[CpuID] = [b].[ID])" &
+            " and [x].[AppName] not in (select [AppName] from [Applications] where [CpuID] = iif([x].[CpuID] = [a].[ID], [b].[ID], [a].[ID]))",
+            "ComputerName,AppName,Change,", "Computer,Software Name,Added/Removed,")
     End Sub
     Sub computerByOu()
+        computerGroups("OU", "", "ComputerName,Username,", "Computer,Last Logged On,")
     End Sub
     Sub computerByDescrition()
         Dim sqlstr, sqlstr3 As String
@@ -91,14 +117,45 @@ Partial Public Class _Default
 
         dispColArray = "ComputerName,Username,"
         dispFullColArray = "Computer,Last Logged On,"
+        computerGroups("Description", "", dispColArray, dispFullColArray)
     End Sub
     Sub avgRamByOu()
+        computerGroups("OU", "Memory", "ComputerName,Username,Memory,", "Computer,Last Logged On,RAM (Mbs),")
     End Sub
     Sub avgRamByDescription()
+        computerGroups("Description", "Memory", "ComputerName,Username,Memory,", "Computer,Last Logged On,RAM (Mbs),")
     End Sub
     Sub avgCpuSpeedByOu()
+        computerGroups("OU", "CpuSpeed", "ComputerName,Username,CpuSpeed,", "Computer,Last Logged On,Cpu (Mhz),")
     End Sub
     Sub avgCpuSpeedByDescription()
+        computerGroups("Description", "CpuSpeed", "ComputerName,Username,CpuSpeed,", "Computer,Last Logged On,Cpu (Mhz),")
+    End Sub
+
+    ' The computers of the month counted by field (and the average of avgField) in the summary
+    ' table, and under it one grid of the computers for each value of field.
+    Sub computerGroups(ByVal field As String, ByVal avgField As String, ByVal dispColArray As String, ByVal dispFullColArray As String)
+        Dim ds As New System.Web.UI.WebControls.AccessDataSource
+        Dim sqlstr As String
+        Dim a, d As Integer
+        MultiView1.ActiveViewIndex = 0
+        ds.DataFile = Server.MapPath("App_Data\ComputerReporter.mdb")
+        sqlstr = "select [" & field & "] as [Separated By " & field & "], count([" & field & "]) as [Records Found]"
+        If avgField <> "" Then sqlstr = sqlstr & ", round(avg([" & avgField & "]),2) as [Average " & avgField & "]"
+        ds.SelectCommand = sqlstr & " from [Hardware] where [iMonth] = ? and [iYear] = ? group by [" & field & "] order by count([" & field & "]) DESC"
+        ds.SelectParameters.Add("iMonth", TypeCode.Int32, CStr(mon))
+        ds.SelectParameters.Add("iYear", TypeCode.Int32, CStr(yr))
+        gridSummary.DataSource = ds
+        gridSummary.DataBind()
+
+        ds.SelectCommand = "select * from [Hardware] where [iMonth] = ? and [iYear] = ? and [" & field & "] = ? order by [ComputerName]"
+        ds.SelectParameters.Add(field, "")
+        d = 0
+        For a = 0 To gridSummary.Rows.Count - 1
+            ds.SelectParameters(field).DefaultValue = Server.HtmlDecode(gridSummary.Rows(a).Cells(0).Text)
+            d = d + addGroupGrid(ds, a, dispColArray, dispFullColArray)
+        Next
+        lblTop.Text = "Found (" & d & ") records total"
     End Sub
 #End Region
 
@@ -122,6 +179,9 @@ Partial Public Class _Default
         Else
             ds.SelectCommand = lblsqlstr.Text
         End If
+        ' The month of a Top Computer Report; a search takes no parameters.
+        ds.SelectParameters.Add("iMonth", TypeCode.Int32, CStr(mon))
+        ds.SelectParameters.Add("iYear", TypeCode.Int32, CStr(yr))
         ds.DataBind()
         gridSingle.AllowSorting = True
         gridSingle.DataSource = ds
@@ -297,7 +357,6 @@ Partial Public Class _Default
         Dim sqlsep As String
         sqlsep = Request.Item("lstSeparate")
         If sqlsep = "" Then
-            MultiView1.ActiveViewIndex = 1
             'GET SELECTION STRING
             sqlstr = "select distinct Hardware.ID,Hardware.iMonth,Hardware.iYear" & " " & dispFullCols & " from [Applications] INNER JOIN [Hardware] ON [Applications].[CpuID] = [Hardware].[ID]"
             If cls1cri <> "" And cls1val <> "" Then
@@ -312,28 +371,7 @@ Partial Public Class _Default
                     sqlstr = sqlstr & " Where [Hardware].[date] <= #" & cls2val2 & "#"
                 End If
             End If
-            lblsqlstr.Text = sqlstr
-
-            Dim ctrlcol As BoundField
-            Dim scolhdr As Object
-            Dim ctrlcolstr As String
-            scolhdr = Split(dispFullColArray, ",")
-            a = 0
-            For Each ctrlcolstr In Split(dispColArray, ",")
-                If Not ctrlcolstr = "" Then
-                    ctrlcol = New System.Web.UI.WebControls.BoundField
-                    ctrlcol.DataField = ctrlcolstr
-                    ctrlcol.HeaderText = scolhdr(a)
-                    ctrlcol.SortExpression = ctrlcolstr
-
-                    a = a + 1
-                    gridSingle.Columns.Add(ctrlcol)
-                End If
-            Next
-
-            ibindData("")
-
-            lblTop.Text = "Found (" & gridSingle.Rows.Count & ") records"
+            singleGrid(sqlstr, dispColArray, dispFullColArray)
 
         Else
             MultiView1.ActiveViewIndex = 0
@@ -363,22 +401,9 @@ Partial Public Class _Default
             gridSummary.DataBind()
 
 
-            Dim grid As System.Web.UI.WebControls.GridView()
-            Dim h0 As System.Web.UI.WebControls.Label()
-            Dim h0b As System.Web.UI.WebControls.Label()
-            Dim grid2 As Object
-            Dim ctrlcol2 As BoundField
-            Dim ctrlcolstr2 As String
-            Dim c, d As Object
+            Dim d As Object
             d = 0
             For a = 0 To gridSummary.Rows.Count - 1
-                ReDim grid(gridSummary.Rows.Count - 1)
-                ReDim h0(gridSummary.Rows.Count - 1)
-                ReDim h0b(gridSummary.Rows.Count - 1)
-                grid(a) = New GridView
-                h0(a) = New Label
-                h0b(a) = New Label
-
                 sqlstr2 = ""
                 sqlstr2 = "select distinct Hardware.ID, Hardware.iMonth, Hardware.iYear" & " " & dispFullCols & " from [Applications] INNER JOIN [Hardware] ON [Applications].[CpuID] = [Hardware].[ID]"
                 If cls1cri <> "" And cls1val <> "" Then
@@ -400,54 +425,7 @@ Partial Public Class _Default
                     ds2.SelectCommand = sqlstr2 & " Where [" & sqlsep & "] = '" & gridSummary.Rows(a).Cells(0).Text & "'"
                 End If
                 ds2.DataBind()
-
-
-                grid(a).HeaderStyle.BackColor = Drawing.Color.SteelBlue
-                grid(a).HeaderStyle.ForeColor = Drawing.Color.White
-                grid(a).HeaderStyle.Font.Size = "10"
-                grid(a).AlternatingRowStyle.BackColor = Drawing.Color.LightSteelBlue
-                grid(a).Style("Font-Size") = "Smaller"
-                grid(a).AutoGenerateColumns = False
-                grid(a).HeaderStyle.HorizontalAlign = HorizontalAlign.Center
-                grid(a).RowStyle.HorizontalAlign = HorizontalAlign.Center
-
-
-                'Create Details Button
-                Dim dispColArray2() As String = {"ID", "iMonth", "iYear"}
-                Dim ctrlcolDet As New HyperLinkField
-                ctrlcolDet.Text = "View"
-                ctrlcolDet.HeaderText = "View Details"
-                ctrlcolDet.DataNavigateUrlFields = dispColArray2
-                ctrlcolDet.DataNavigateUrlFormatString = "Details.aspx?t=1&c={0}&m={1}&y={2}"
-                grid(a).Columns.Add(ctrlcolDet)
-
-                'Create Columns from dispFullColArray
-                grid2 = Split(dispFullColArray, ",")
-                c = 0
-                For Each ctrlcolstr2 In Split(dispColArray, ",")
-                    If Not ctrlcolstr2 = "" Then
-                        ctrlcol2 = New System.Web.UI.WebControls.BoundField
-                        ctrlcol2.DataField = ctrlcolstr2
-                        ctrlcol2.HeaderText = grid2(c)
-                        ctrlcol2.SortExpression = ctrlcolstr2
-
-                        c = c + 1
-                        grid(a).Columns.Add(ctrlcol2)
-                    End If
-                Next
-                grid(a).DataSource = ds2
-                grid(a).DataBind()
-
-                d = d + Int(gridSummary.Rows(a).Cells(1).Text)
-
-                h0(a).Text = gridSummary.Rows(a).Cells(0).Text & " (" & gridSummary.Rows(a).Cells(1).Text & ")"
-                h0(a).Style("Font-Size") = "Smaller"
-                h0(a).Style("Font-Bold") = True
-
-                h0b(a).Height = "50"
-                Form.Controls.Add(h0b(a))
-                Form.Controls.Add(h0(a))
-                Form.Controls.Add(grid(a))
+                d = d + addGroupGrid(ds2, a, dispColArray, dispFullColArray)
 
                 lblTop.Text = "Found (" & d & ") records total"
 
@@ -457,6 +435,80 @@ Partial Public Class _Default
         Dim b2 As New System.Web.UI.WebControls.Label
         b2.Height = "20"
         Form.Controls.Add(b2)
+    End Sub
+
+    ' The one grid (View2) of the rows of sqlstr, with a column for each field of dispColArray.
+    Sub singleGrid(ByVal sqlstr As String, ByVal dispColArray As String, ByVal dispFullColArray As String)
+        MultiView1.ActiveViewIndex = 1
+        lblsqlstr.Text = sqlstr
+        addColumns(gridSingle, dispColArray, dispFullColArray)
+
+        ibindData("")
+
+        lblTop.Text = "Found (" & gridSingle.Rows.Count & ") records"
+    End Sub
+
+    ' Adds under the summary table the grid of its row a, bound to ds2, with View Details links,
+    ' headed by the row's value and count; returns the count.
+    Function addGroupGrid(ByVal ds2 As System.Web.UI.WebControls.AccessDataSource, ByVal a As Integer, ByVal dispColArray As String, ByVal dispFullColArray As String) As Integer
+        Dim grid As New GridView
+        Dim h0 As New Label
+        Dim h0b As New Label
+
+        grid.HeaderStyle.BackColor = Drawing.Color.SteelBlue
+        grid.HeaderStyle.ForeColor = Drawing.Color.White
+        grid.HeaderStyle.Font.Size = "10"
+        grid.AlternatingRowStyle.BackColor = Drawing.Color.LightSteelBlue
+        grid.Style("Font-Size") = "Smaller"
+        grid.AutoGenerateColumns = False
+        grid.HeaderStyle.HorizontalAlign = HorizontalAlign.Center
+        grid.RowStyle.HorizontalAlign = HorizontalAlign.Center
+
+
+        'Create Details Button
+        Dim dispColArray2() As String = {"ID", "iMonth", "iYear"}
+        Dim ctrlcolDet As New HyperLinkField
+        ctrlcolDet.Text = "View"
+        ctrlcolDet.HeaderText = "View Details"
+        ctrlcolDet.DataNavigateUrlFields = dispColArray2
+        ctrlcolDet.DataNavigateUrlFormatString = "Details.aspx?t=1&c={0}&m={1}&y={2}"
+        grid.Columns.Add(ctrlcolDet)
+
+        'Create Columns from dispFullColArray
+        addColumns(grid, dispColArray, dispFullColArray)
+        grid.DataSource = ds2
+        grid.DataBind()
+
+        h0.Text = gridSummary.Rows(a).Cells(0).Text & " (" & gridSummary.Rows(a).Cells(1).Text & ")"
+        h0.Style("Font-Size") = "Smaller"
+        h0.Style("Font-Bold") = True
+
+        h0b.Height = "50"
+        Form.Controls.Add(h0b)
+        Form.Controls.Add(h0)
+        Form.Controls.Add(grid)
+        Return Int(gridSummary.Rows(a).Cells(1).Text)
+    End Function
+
+    ' Adds to grid a column for each field of dispColArray, headed by its name in dispFullColArray.
+    Sub addColumns(ByVal grid As GridView, ByVal dispColArray As String, ByVal dispFullColArray As String)
+        Dim ctrlcol As BoundField
+        Dim scolhdr As Object
+        Dim ctrlcolstr As String
+        Dim a As Integer
+        scolhdr = Split(dispFullColArray, ",")
+        a = 0
+        For Each ctrlcolstr In Split(dispColArray, ",")
+            If Not ctrlcolstr = "" Then
+                ctrlcol = New System.Web.UI.WebControls.BoundField
+                ctrlcol.DataField = ctrlcolstr
+                ctrlcol.HeaderText = scolhdr(a)
+                ctrlcol.SortExpression = ctrlcolstr
+
+                a = a + 1
+                grid.Columns.Add(ctrlcol)
+            End If
+        Next
     End Sub
 
     Protected Sub gridSingle_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles gridSingle.SelectedIndexChanged
