@@ -1,4 +1,3 @@
-Imports System.Net
 Imports System.Text.RegularExpressions
 Imports Xunit
 
@@ -46,7 +45,6 @@ Public Class CompareComputersTests
     Public Sub ClearFormReloadsThePage()
         Dim page = site.Page("CompareComputers.aspx")
         Dim cleared = site.Post("CompareComputers.aspx", New Dictionary(Of String, String)(Site.Fields(page)) From {{"btnCancel", "Clear Form"}})
-        Assert.Equal(HttpStatusCode.Found, cleared.StatusCode)
-        Assert.Equal("/CompareComputers.aspx", cleared.Headers.Location.OriginalString)
+        Assert.Equal("/CompareComputers.aspx", Site.Redirect(cleared))
     End Sub
 End Class

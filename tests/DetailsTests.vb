@@ -1,4 +1,3 @@
-Imports System.Net
 Imports Xunit
 
 <Collection("site")>
@@ -10,11 +9,6 @@ Public Class DetailsTests
         Me.site = site
         site.Reset()
     End Sub
-
-    Private Function Redirect(ByVal response As Net.Http.HttpResponseMessage) As String
-        Assert.Equal(HttpStatusCode.Found, response.StatusCode)
-        Return response.Headers.Location.OriginalString.TrimStart("/"c)
-    End Function
 
     <Fact>
     Public Sub OneComputerShowsItsHardwareAndSoftwareAndForThisMonthItsRecordLink()
@@ -50,7 +44,7 @@ Public Class DetailsTests
         Dim page = site.Page(url)
         Assert.Contains("Computer with ""Office"" " & MonthName(Today.Month) & " " & Today.Year, page)
         Assert.Equal({"PC-ONE", "PC-TWO"}, Site.Cells(page, "gridSoftList").Where(Function(c) c.StartsWith("PC-")))
-        Assert.Equal("Details.aspx?t=1&c=" & two & thisMonth, Redirect(site.PostBack(url, page, "gridSoftList", "Select$1")))
+        Assert.Equal("/Details.aspx?t=1&c=" & two & thisMonth, Site.Redirect(site.PostBack(url, page, "gridSoftList", "Select$1")))
     End Sub
 
     <Fact>
@@ -58,10 +52,10 @@ Public Class DetailsTests
         Dim id = site.AddComputer("PC-ONE", Today)
         site.Sql("insert into MonthCheck values (" & id & ", " & Today.Month & ", " & Today.Year & ");")
         Dim url = "Details.aspx?t=1&c=" & id & thisMonth
-        Dim update = Redirect(site.PostBack(url, site.Page(url), "lnkAllowUpdate"))
-        Assert.Equal("Details.aspx?t=3&c=" & id & thisMonth, update)
+        Dim update = Site.Redirect(site.PostBack(url, site.Page(url), "lnkAllowUpdate"))
+        Assert.Equal("/Details.aspx?t=3&c=" & id & thisMonth, update)
 
-        Assert.Contains("Save Record?", site.Page(update))
+        Assert.Contains("Save Record?", site.Page(update.TrimStart("/"c)))
         Assert.Equal("0", site.Sql("select count(*) from MonthCheck;"))
     End Sub
 
@@ -69,10 +63,10 @@ Public Class DetailsTests
     Public Sub SaveRecordInsertsTheMonthCheckRow()
         Dim id = site.AddComputer("PC-ONE", Today)
         Dim url = "Details.aspx?t=1&c=" & id & thisMonth
-        Dim save = Redirect(site.PostBack(url, site.Page(url), "lnkSaveRecord"))
-        Assert.Equal("Details.aspx?t=4&c=" & id & thisMonth, save)
+        Dim save = Site.Redirect(site.PostBack(url, site.Page(url), "lnkSaveRecord"))
+        Assert.Equal("/Details.aspx?t=4&c=" & id & thisMonth, save)
 
-        Assert.Contains("Allow Update Now", site.Page(save))
+        Assert.Contains("Allow Update Now", site.Page(save.TrimStart("/"c)))
         Assert.Equal(id & "|" & Today.Month & "|" & Today.Year, site.Sql("select * from MonthCheck;"))
     End Sub
 End Class

@@ -1,4 +1,3 @@
-Imports System.Net
 Imports System.Text.RegularExpressions
 Imports Xunit
 
@@ -73,8 +72,7 @@ Public Class ReportsTests
     Public Sub ClearFormReloadsTheQueryForm()
         Dim page = site.Page("Reports.aspx")
         Dim cleared = site.Post("Reports.aspx", New Dictionary(Of String, String)(Site.Fields(page)) From {{"btnCancel", "ClearForm"}})
-        Assert.Equal(HttpStatusCode.Found, cleared.StatusCode)
-        Assert.Equal("/Reports.aspx", cleared.Headers.Location.OriginalString)
+        Assert.Equal("/Reports.aspx", Site.Redirect(cleared))
     End Sub
 
     <Fact>

@@ -1,4 +1,3 @@
-Imports System.Net
 Imports System.Text.RegularExpressions
 Imports Xunit
 
@@ -45,8 +44,7 @@ Public Class ResultsTests
         Assert.Equal({"PC-TWO", "PC-ONE"}, Computers(descending))
 
         Dim view = site.PostBack("Results.aspx", descending, "gridSingle", "Select$0")
-        Assert.Equal(HttpStatusCode.Found, view.StatusCode)
-        Assert.Equal("/Details.aspx?t=1&c=" & two & "&m=" & Today.Month & "&y=" & Today.Year, view.Headers.Location.OriginalString)
+        Assert.Equal("/Details.aspx?t=1&c=" & two & "&m=" & Today.Month & "&y=" & Today.Year, Site.Redirect(view))
     End Sub
 
     <Fact>

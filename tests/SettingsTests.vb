@@ -1,4 +1,3 @@
-Imports System.Net
 Imports System.Text.RegularExpressions
 Imports Xunit
 
@@ -80,8 +79,7 @@ Public Class SettingsTests
     Public Sub CancelReloadsTheSettings()
         Dim page = site.Page("Settings.aspx")
         Dim cancel = site.PostBack("Settings.aspx", page, "", "", New Dictionary(Of String, String) From {{"txtHDLevel", "1"}, {"btnCancel", "Cancel"}})
-        Assert.Equal(HttpStatusCode.Found, cancel.StatusCode)
-        Assert.Equal("/Settings.aspx", cancel.Headers.Location.OriginalString)
+        Assert.Equal("/Settings.aspx", Site.Redirect(cancel))
         Assert.Equal("80.0", site.Sql("select HDValue from _Settings;"))
     End Sub
 End Class

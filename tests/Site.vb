@@ -99,6 +99,12 @@ Public Class Site
         Return client.PostAsync(BaseUrl & url, New FormUrlEncodedContent(fields)).Result
     End Function
 
+    ''' <summary>Where a redirect sends the browser.</summary>
+    Public Shared Function Redirect(ByVal response As HttpResponseMessage) As String
+        Assert.Equal(HttpStatusCode.Found, response.StatusCode)
+        Return response.Headers.Location.OriginalString
+    End Function
+
     Public Shared Function Text(ByVal response As HttpResponseMessage) As String
         Assert.Equal(HttpStatusCode.OK, response.StatusCode)
         Return response.Content.ReadAsStringAsync().Result

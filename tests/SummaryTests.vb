@@ -1,4 +1,3 @@
-Imports System.Net
 Imports Xunit
 
 <Collection("site")>
@@ -10,11 +9,6 @@ Public Class SummaryTests
     Public Sub New(ByVal site As Site)
         Me.site = site
         site.Reset()
-    End Sub
-
-    Private Shared Sub AssertOpens(ByVal response As Net.Http.HttpResponseMessage, ByVal url As String)
-        Assert.Equal(HttpStatusCode.Found, response.StatusCode)
-        Assert.Equal(url, response.Headers.Location.OriginalString)
     End Sub
 
     <Fact>
@@ -52,8 +46,7 @@ Public Class SummaryTests
 
         Dim page = site.Page("")
         Assert.Equal({"View Details", "Computer", "Free(Gb)", "Total(Gb)", "Used(%)", "PC-FULL", "10", "100", "90"}, Site.Cells(page, "gridHD"))
-        AssertOpens(site.PostBack("Default.aspx", page, "gridHD", "Select$0"),
-                    "/Details.aspx?t=1&c=" & full & "&m=" & Today.Month & "&y=" & Today.Year)
+        Assert.Equal("/Details.aspx?t=1&c=" & full & "&m=" & Today.Month & "&y=" & Today.Year, Site.Redirect(site.PostBack("Default.aspx", page, "gridHD", "Select$0")))
     End Sub
 
     <Fact>
@@ -64,8 +57,7 @@ Public Class SummaryTests
         Dim page = site.Page("")
         Assert.Equal({"PC-SMALL", "512", "user-PC-SMALL"}, Site.Cells(page, "gridRam").Skip(5).Take(3))
         Assert.DoesNotContain("PC-EDGE", page)
-        AssertOpens(site.PostBack("Default.aspx", page, "gridRam", "Select$0"),
-                    "/Details.aspx?t=1&c=" & small & "&m=" & Today.Month & "&y=" & Today.Year)
+        Assert.Equal("/Details.aspx?t=1&c=" & small & "&m=" & Today.Month & "&y=" & Today.Year, Site.Redirect(site.PostBack("Default.aspx", page, "gridRam", "Select$0")))
     End Sub
 
     <Fact>
@@ -76,8 +68,7 @@ Public Class SummaryTests
 
         Dim page = site.Page("")
         Assert.Equal({"View Details", "Software Name", "Computer Count", "OfficeSuite", "2"}, Site.Cells(page, "gridSoftYes"))
-        AssertOpens(site.PostBack("Default.aspx", page, "gridSoftYes", "Select$0"),
-                    "/Details.aspx?t=2&s=OfficeSuite&m=" & Today.Month & "&y=" & Today.Year)
+        Assert.Equal("/Details.aspx?t=2&s=OfficeSuite&m=" & Today.Month & "&y=" & Today.Year, Site.Redirect(site.PostBack("Default.aspx", page, "gridSoftYes", "Select$0")))
     End Sub
 
     <Fact>

@@ -1,4 +1,3 @@
-Imports System.Net
 Imports System.Text.RegularExpressions
 Imports Xunit
 
@@ -32,9 +31,7 @@ Public Class TopReportsTests
 
     <Fact>
     Public Sub ComputerComparisionOpensCompareComputers()
-        Dim response = site.Get("Results.aspx?c=y&p=1")
-        Assert.Equal(HttpStatusCode.Found, response.StatusCode)
-        Assert.Equal("/CompareComputers.aspx", response.Headers.Location.OriginalString)
+        Assert.Equal("/CompareComputers.aspx", Site.Redirect(site.Get("Results.aspx?c=y&p=1")))
     End Sub
 
     <Fact>
@@ -48,7 +45,7 @@ Public Class TopReportsTests
             Assert.Single(Rows(page))
         Next
         Dim view = site.PostBack(url, page, "gridSingle", "Select$0")
-        Assert.Equal("/Details.aspx?t=1&c=" & one & "&m=1&y=2026", view.Headers.Location.OriginalString)
+        Assert.Equal("/Details.aspx?t=1&c=" & one & "&m=1&y=2026", Site.Redirect(view))
     End Sub
 
     <Fact>
@@ -59,7 +56,7 @@ Public Class TopReportsTests
         page = Site.Text(site.PostBack(url, page, "gridSingle", "Sort$Change"))
         Assert.Equal({"PC-ONE|Chrome|Added", "PC-ONE|Steam|Removed"}, Rows(page))
         Dim view = site.PostBack(url, page, "gridSingle", "Select$1")
-        Assert.Equal("/Details.aspx?t=1&c=" & one & "&m=1&y=2026", view.Headers.Location.OriginalString)
+        Assert.Equal("/Details.aspx?t=1&c=" & one & "&m=1&y=2026", Site.Redirect(view))
     End Sub
 
     <Fact>
