@@ -51,12 +51,12 @@ Public Class ResultsTests
     Public Sub SeparatedSearchGivesSummaryAndOneGridPerValue()
         Dim one = site.AddComputer("PC-ONE", Today, ou:="Sales")
         site.AddComputer("PC-TWO", Today, ou:="Sales")
-        site.AddComputer("PC-THREE", Today, ou:="IT")
+        site.AddComputer("PC-THREE", Today, ou:="R&D")
 
         Dim page = Search("lstSeparate", "Hardware].[OU", "chkShowSummary", "on")
         Assert.Contains("Found (3) records total", page)
-        Assert.Matches("<td>Sales</td><td>2</td>[\s\S]*<td>IT</td><td>1</td>", page)
-        Assert.Matches("Sales \(2\)</span>[\s\S]*PC-ONE[\s\S]*IT \(1\)</span>[\s\S]*PC-THREE", page)
+        Assert.Matches("<td>Sales</td><td>2</td>[\s\S]*<td>R&amp;D</td><td>1</td>", page)
+        Assert.Matches("Sales \(2\)</span>[\s\S]*PC-ONE[\s\S]*R&amp;D \(1\)</span>[\s\S]*PC-THREE", page)
         Assert.Contains("Details.aspx?t=1&amp;c=" & one & "&amp;m=" & Today.Month & "&amp;y=" & Today.Year, page)
 
         Assert.DoesNotContain("id=""gridSummary""", Search("lstSeparate", "Hardware].[OU"))

@@ -30,7 +30,6 @@ Partial Public Class _Default
         gridAppSettings.DataSource = ds
         gridAppSettings.DataBind()
 
-        If Not Request.Item("lblsqlstr") = "" Then lblsqlstr.Text = Request.Item("lblsqlstr")
         If Not Request.Item("lbliOrderAsc") = "" Then lbliOrderAsc.Text = Request.Item("lbliOrderAsc")
         mon = Request.QueryString("m")
         yr = Request.QueryString("y")
@@ -179,7 +178,8 @@ Partial Public Class _Default
         Else
             ds.SelectCommand = lblsqlstr.Text
         End If
-        ' The month of a Top Computer Report; a search takes no parameters.
+        ' The value of a search's criterion, or the month of a Top Computer Report.
+        If ViewState("cls1val") <> "" Then ds.SelectParameters.Add("cls1val", ViewState("cls1val"))
         ds.SelectParameters.Add("iMonth", TypeCode.Int32, CStr(mon))
         ds.SelectParameters.Add("iYear", TypeCode.Int32, CStr(yr))
         ds.DataBind()
@@ -199,36 +199,37 @@ Partial Public Class _Default
         cls1cri = Request.Item("lstSrchCri1")
         cls1how = Request.Item("lstSrchHow1")
         cls1val = Request.Item("txtSrchVal1")
-        cls1val = Replace(cls1val, "'", "''")
+        ' The field is a column name: letters and digits alone.
+        If cls1cri Like "*[!0-9A-Za-z]*" Then cls1cri = ""
 
-        'Alter sql statement to search for results
+        'Alter sql statement to search for results: the operator, and the value's pattern ({0} is the value)
         Select Case cls1how
             Case "StartsWith"
-                cls1how1 = " like '"
-                cls1how2 = "%'"
+                cls1how1 = " like "
+                cls1how2 = "{0}%"
             Case "Contains"
-                cls1how1 = " like '%"
-                cls1how2 = "%'"
+                cls1how1 = " like "
+                cls1how2 = "%{0}%"
             Case "EndsWith"
-                cls1how1 = " like '%"
-                cls1how2 = "'"
+                cls1how1 = " like "
+                cls1how2 = "%{0}"
             Case "Equals"
                 If cls1cri = "CpuSpeed" Or cls1cri = "Memory" Then
                     If IsNumeric(cls1val) Then
                         cls1how1 = " = "
-                        cls1how2 = ""
+                        cls1how2 = "{0}"
                     Else
                         cls1val = ""
                     End If
                 Else
-                    cls1how1 = " = '"
-                    cls1how2 = "'"
+                    cls1how1 = " = "
+                    cls1how2 = "{0}"
                 End If
             Case "GreaterThan"
                 If cls1cri = "CpuSpeed" Or cls1cri = "Memory" Then
                     If IsNumeric(cls1val) Then
                         cls1how1 = " > "
-                        cls1how2 = ""
+                        cls1how2 = "{0}"
                     Else
                         cls1val = ""
                     End If
@@ -239,7 +240,7 @@ Partial Public Class _Default
                 If cls1cri = "CpuSpeed" Or cls1cri = "Memory" Then
                     If IsNumeric(cls1val) Then
                         cls1how1 = " < "
-                        cls1how2 = ""
+                        cls1how2 = "{0}"
                     Else
                         cls1val = ""
                     End If
@@ -253,6 +254,8 @@ Partial Public Class _Default
                 cls1how1 = ""
                 cls1how2 = ""
         End Select
+        ' The value goes to the query as its parameter, kept for the sorting of the grid.
+        If cls1cri <> "" And cls1val <> "" Then ViewState("cls1val") = Replace(cls1how2, "{0}", cls1val)
 
 
         'GET SELECTION STRING
@@ -356,11 +359,13 @@ Partial Public Class _Default
 
         Dim sqlsep As String
         sqlsep = Request.Item("lstSeparate")
+        ' A column of Hardware, in the form "Hardware].[OU" that the list gives.
+        If Replace(sqlsep, "Hardware].[", "") Like "*[!0-9A-Za-z]*" Then sqlsep = ""
         If sqlsep = "" Then
             'GET SELECTION STRING
             sqlstr = "select distinct Hardware.ID,Hardware.iMonth,Hardware.iYear" & " " & dispFullCols & " from [Applications] INNER JOIN [Hardware] ON [Applications].[CpuID] = [Hardware].[ID]"
             If cls1cri <> "" And cls1val <> "" Then
-                sqlstr = sqlstr & " where " & cls1cri & cls1how1 & cls1val & cls1how2
+                sqlstr = sqlstr & " where " & cls1cri & cls1how1 & "?"
                 If cls2cri1 <> "" Then sqlstr = sqlstr & " and [Hardware].[date] >= #" & cls2cri1 & "#"
                 If cls2val2 <> "" Then sqlstr = sqlstr & " and [Hardware].[date] <= #" & cls2val2 & "#"
             Else
@@ -378,7 +383,7 @@ Partial Public Class _Default
             sqlstr = "select distinct [" & sqlsep & "] as [Separated By " & Replace(sqlsep, "Hardware].[", "") & "], count([" & sqlsep & "]) as [Records Found]"
             sqlstr = sqlstr & " from (select distinct [" & sqlsep & "]" & dispFullCols & " from [Applications] INNER JOIN [Hardware] ON [Applications].[CpuID] = [Hardware].[ID]"
             If cls1cri <> "" And cls1val <> "" Then
-                sqlstr = sqlstr & " where " & cls1cri & cls1how1 & cls1val & cls1how2
+                sqlstr = sqlstr & " where " & cls1cri & cls1how1 & "?"
                 If cls2cri1 <> "" Then sqlstr = sqlstr & " and [Hardware].[date] >= #" & cls2cri1 & "#"
                 If cls2val2 <> "" Then sqlstr = sqlstr & " and [Hardware].[date] <= #" & cls2val2 & "#"
             Else
@@ -394,6 +399,7 @@ Partial Public Class _Default
             Dim ds2 As New System.Web.UI.WebControls.AccessDataSource
             ds2.DataFile = Server.MapPath("App_Data\ComputerReporter.mdb")
             ds2.SelectCommand = sqlstr
+            If ViewState("cls1val") <> "" Then ds2.SelectParameters.Add("cls1val", ViewState("cls1val"))
             ds2.DataBind()
 
             If cls2val4 = "" Then gridSummary.Visible = False
@@ -403,11 +409,12 @@ Partial Public Class _Default
 
             Dim d As Object
             d = 0
+            ds2.SelectParameters.Add("sqlsep", "")
             For a = 0 To gridSummary.Rows.Count - 1
                 sqlstr2 = ""
                 sqlstr2 = "select distinct Hardware.ID, Hardware.iMonth, Hardware.iYear" & " " & dispFullCols & " from [Applications] INNER JOIN [Hardware] ON [Applications].[CpuID] = [Hardware].[ID]"
                 If cls1cri <> "" And cls1val <> "" Then
-                    sqlstr2 = sqlstr2 & " where " & cls1cri & cls1how1 & cls1val & cls1how2
+                    sqlstr2 = sqlstr2 & " where " & cls1cri & cls1how1 & "?"
                     If cls2cri1 <> "" Then sqlstr2 = sqlstr2 & " and [Hardware].[date] >= #" & cls2cri1 & "#"
                     If cls2val2 <> "" Then sqlstr2 = sqlstr2 & " and [Hardware].[date] <= #" & cls2val2 & "#"
                 Else
@@ -420,10 +427,11 @@ Partial Public Class _Default
                 End If
 
                 If InStr(sqlstr2, " where ") > 0 Then
-                    ds2.SelectCommand = sqlstr2 & " and [" & sqlsep & "] = '" & gridSummary.Rows(a).Cells(0).Text & "'"
+                    ds2.SelectCommand = sqlstr2 & " and [" & sqlsep & "] = ?"
                 Else
-                    ds2.SelectCommand = sqlstr2 & " Where [" & sqlsep & "] = '" & gridSummary.Rows(a).Cells(0).Text & "'"
+                    ds2.SelectCommand = sqlstr2 & " Where [" & sqlsep & "] = ?"
                 End If
+                ds2.SelectParameters("sqlsep").DefaultValue = Server.HtmlDecode(gridSummary.Rows(a).Cells(0).Text)
                 ds2.DataBind()
                 d = d + addGroupGrid(ds2, a, dispColArray, dispFullColArray)
 
