@@ -32,6 +32,7 @@ Public Class DetailsTests
         page = site.Page("Details.aspx?t=1&c=" & old & "&m=" & before.Month & "&y=" & before.Year)
         Assert.DoesNotContain("Allow Update Now", page)
         Assert.DoesNotContain("Save Record?", page)
+        Assert.DoesNotContain(" for ", site.Page("Details.aspx?t=1&c=" & id & "&m=" & before.Month & "&y=" & before.Year))
     End Sub
 
     <Fact>

@@ -14,10 +14,12 @@ Public Class ReportsTests
         Return Regex.Match(page, "<input[^>]*name=""" & name & """[^>]*>").Value
     End Function
 
-    ''' <summary>Picks a day on a calendar, as its day link does.</summary>
-    Private Function PickDay(ByVal page As String, ByVal calendar As String, ByVal day As Date) As String
-        Dim shown = Site.Text(site.Post("Reports.aspx", New Dictionary(Of String, String)(Site.Fields(page)) From {
-            {"img" & calendar & "Date.x", "4"}, {"img" & calendar & "Date.y", "4"}}))
+    ''' <summary>Picks a day on a calendar, as its day link does, with typed in the other date box.</summary>
+    Private Function PickDay(ByVal page As String, ByVal calendar As String, ByVal day As Date, Optional ByVal typed As String = Nothing) As String
+        Dim form = New Dictionary(Of String, String)(Site.Fields(page)) From {
+            {"img" & calendar & "Date.x", "4"}, {"img" & calendar & "Date.y", "4"}}
+        If typed IsNot Nothing Then form(If(calendar = "Start", "txtEndDate", "txtStartDate")) = typed
+        Dim shown = Site.Text(site.Post("Reports.aspx", form))
         Assert.Contains("id=""Cal" & calendar & """", shown)
         Return Site.Text(site.PostBack("Reports.aspx", shown, "Cal" & calendar, (day - New Date(2000, 1, 1)).Days.ToString()))
     End Function
@@ -57,6 +59,10 @@ Public Class ReportsTests
         Assert.Contains("value=""" & first.ToString("M/d/yyyy") & """", Box(earlier, "txtEndDate"))
         Assert.DoesNotContain("color:Red", Box(earlier, "txtEndDate"))
         Assert.Matches("value=""" & first.ToString("M/d/yyyy") & """.*color:Red", Box(earlier, "txtStartDate"))
+
+        ' Text that is no date in the other box is left as it is.
+        Assert.Contains("value=""soon""", Box(PickDay(page, "Start", first, "soon"), "txtEndDate"))
+        Assert.Contains("value=""soon""", Box(PickDay(page, "End", first, "soon"), "txtStartDate"))
     End Sub
 
     <Fact>

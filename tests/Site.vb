@@ -20,6 +20,11 @@ Public Class Site
     Private ReadOnly client As HttpClient
 
     Public Sub New()
+        Me.New(Nothing)
+    End Sub
+
+    ''' <summary>A site whose clock starts at fakeNow (yyyy-MM-dd HH:mm:ss), with libfaketime.</summary>
+    Friend Sub New(ByVal fakeNow As String)
         Root = AppContext.BaseDirectory
         Do Until File.Exists(Path.Combine(Root, "start.sh"))
             Root = Path.GetDirectoryName(Root)
@@ -37,6 +42,10 @@ Public Class Site
 
         Dim start As New ProcessStartInfo(Path.Combine(Root, "start.sh"), port.ToString())
         start.Environment("SITE") = folder
+        If fakeNow IsNot Nothing Then
+            start.Environment("LD_PRELOAD") = "/usr/lib/x86_64-linux-gnu/faketime/libfaketime.so.1"
+            start.Environment("FAKETIME") = "@" & fakeNow
+        End If
         start.RedirectStandardOutput = True
         start.RedirectStandardError = True
         server = Process.Start(start)

@@ -3,8 +3,7 @@ Imports Xunit
 <Collection("site")>
 Public Class SummaryTests
     Private ReadOnly site As Site
-    ' The Summary page takes each month of its list in the current year.
-    Private ReadOnly lastMonth As Date = New Date(Today.Year, Today.AddMonths(-1).Month, 1)
+    Private ReadOnly lastMonth As Date = New Date(Today.Year, Today.Month, 1).AddMonths(-1)
 
     Public Sub New(ByVal site As Site)
         Me.site = site
@@ -36,6 +35,18 @@ Public Class SummaryTests
         Assert.Matches("id=""gridMonth1""[^>]*>\s*<tr[^>]*background-color:SeaGreen", chosen)
         Assert.Contains("PC-THEN", Site.Cells(chosen, "gridHD"))
         Assert.DoesNotContain("PC-NOW", Site.Cells(chosen, "gridHD"))
+
+        ' In February, December is of the year before: its count, its alerts and their View.
+        Using february As New Site("2027-02-15 10:00:00")
+            Dim december = february.AddComputer("PC-DEC", New Date(2026, 12, 3), free:=5)
+            february.AddComputer("PC-DEC-OLD", New Date(2025, 12, 3), free:=5)
+            page = february.Page("")
+            Assert.Equal({"December", "1"}, Site.Cells(page, "gridMonth2"))
+            chosen = Site.Text(february.PostBack("Default.aspx", page, "lstActiveMonth", "",
+                                                 New Dictionary(Of String, String) From {{"lstActiveMonth", "12"}}))
+            Assert.Equal({"PC-DEC"}, Site.Cells(chosen, "gridHD").Where(Function(c) c.StartsWith("PC-")))
+            Assert.Equal("/Details.aspx?t=1&c=" & december & "&m=12&y=2026", Site.Redirect(february.PostBack("Default.aspx", chosen, "gridHD", "Select$0")))
+        End Using
     End Sub
 
     <Fact>

@@ -56,10 +56,10 @@ Partial Class _Default
         Me.CalStart.Visible = False
         Me.txtStartDate.ForeColor = Drawing.Color.Black
 
-        If Me.txtEndDate.Text = "" Then Exit Sub
+        If Not IsDate(Me.txtEndDate.Text) Then Exit Sub
 
-        ' Both boxes must hold text that converts to Date, or CType throws. When the start moves
-        ' past the end, the end is pulled up to match and shown red to mark the automatic change.
+        ' When the start moves past the end, the end is pulled up to match and shown red to mark
+        ' the automatic change.
         If CType(Me.txtStartDate.Text, Date) > CType(Me.txtEndDate.Text, Date) Then
             Me.txtEndDate.Text = Me.txtStartDate.Text
             Me.txtEndDate.ForeColor = Drawing.Color.Red
@@ -74,7 +74,7 @@ Partial Class _Default
         Me.CalEnd.Visible = False
         Me.txtEndDate.ForeColor = Drawing.Color.Black
 
-        If Me.txtStartDate.Text = "" Then Exit Sub
+        If Not IsDate(Me.txtStartDate.Text) Then Exit Sub
 
         ' Mirror of the start-date rule: a start later than the new end is pulled back to it and
         ' shown red.

@@ -31,7 +31,7 @@ Partial Class Details
 
     Protected Sub Page_LoadComplete(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LoadComplete
         If Not IsPostBack Then
-            Select Case Int(type)
+            Select Case Val(type)
                 Case 1
                     singleComputer()
                 Case 2
@@ -101,13 +101,13 @@ Partial Class Details
             listHardware.DataSource = da
             listHardware.DataBind()
 
-            lblTitle.Text = listHardware.Rows(0).Cells(1).Text & " for " & MonthName(mon) & " " & yr
+            If listHardware.Rows.Count > 0 Then lblTitle.Text = listHardware.Rows(0).Cells(1).Text & " for " & MonthName(mon) & " " & yr
 
             da.SelectCommand = "select AppName as [Software Name]  from [Applications] where CpuID = ? and iMonth = ? and iYear = ?"
             da.DataBind()
             gridSoft.DataSource = da
             gridSoft.DataBind()
-            If mon = Month(Now()) Then
+            If mon = Month(Now()) And yr = Year(Now()) Then
                 da.SelectCommand = "select [CpuID] from [MonthCheck] where [CpuID] = ? and iMonth = ? and iYear = ?"
                 da.DataBind()
                 gridMonthCheck.DataSource = da

@@ -119,7 +119,7 @@ Partial Public Class Settings
 
         ' Removes every matching row, because the grid lists distinct names.
         b.DeleteCommand = "delete from SoftwareAlerts where SoftwareName = ? and [YesNo] = true"
-        b.DeleteParameters.Add("SoftwareName", gridSoftYes.Rows(e.RowIndex).Cells(1).Text)
+        b.DeleteParameters.Add("SoftwareName", Server.HtmlDecode(gridSoftYes.Rows(e.RowIndex).Cells(1).Text))
         b.Delete()
         b = Nothing
 

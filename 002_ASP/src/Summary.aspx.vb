@@ -43,7 +43,7 @@ Partial Class Summary
 
         ' variable declarations
         Dim m0 = Month(Now)
-        ' DateAdd wraps across the year boundary, so in February m2 is 12.
+        ' DateAdd wraps across the year boundary, so in February m2 is 12 of the year before.
         Dim m1 = Month(DateAdd("m", -1, Now))
         Dim m2 = Month(DateAdd("m", -2, Now))
         Dim m3 = Month(DateAdd("m", -3, Now))
@@ -59,7 +59,8 @@ Partial Class Summary
 
         ' Set the active month
         intActiveMonth = Request("lstActiveMonth")
-        intActiveYear = y
+        ' The months of the list that are later than this one are of the year before.
+        intActiveYear = If(intActiveMonth > m0, y - 1, y)
 
         ' update label to show what year currently displayed (to prevent ambiguity to user)
         lblActiveYear.Text = intActiveYear
@@ -100,27 +101,27 @@ Partial Class Summary
         gridMonth0.DataSource = ds
         gridMonth0.DataBind()
 
-        ds.SelectCommand = "select count(iMonth) as [" & mn1 & "] from Hardware where iMonth = " & m1 & " and iYear = " & y
+        ds.SelectCommand = "select count(iMonth) as [" & mn1 & "] from Hardware where iMonth = " & m1 & " and iYear = " & Year(DateAdd("m", -1, Now))
         ds.DataBind()
         gridMonth1.DataSource = ds
         gridMonth1.DataBind()
 
-        ds.SelectCommand = "select count(iMonth) as [" & mn2 & "] from Hardware where iMonth = " & m2 & " and iYear = " & y
+        ds.SelectCommand = "select count(iMonth) as [" & mn2 & "] from Hardware where iMonth = " & m2 & " and iYear = " & Year(DateAdd("m", -2, Now))
         ds.DataBind()
         gridMonth2.DataSource = ds
         gridMonth2.DataBind()
 
-        ds.SelectCommand = "select count(iMonth) as [" & mn3 & "] from Hardware where iMonth = " & m3 & " and iYear = " & y
+        ds.SelectCommand = "select count(iMonth) as [" & mn3 & "] from Hardware where iMonth = " & m3 & " and iYear = " & Year(DateAdd("m", -3, Now))
         ds.DataBind()
         gridMonth3.DataSource = ds
         gridMonth3.DataBind()
 
-        ds.SelectCommand = "select count(iMonth) as [" & mn4 & "] from Hardware where iMonth = " & m4 & " and iYear = " & y
+        ds.SelectCommand = "select count(iMonth) as [" & mn4 & "] from Hardware where iMonth = " & m4 & " and iYear = " & Year(DateAdd("m", -4, Now))
         ds.DataBind()
         gridMonth4.DataSource = ds
         gridMonth4.DataBind()
 
-        ds.SelectCommand = "select count(iMonth) as [" & mn5 & "] from Hardware where iMonth = " & m5 & " and iYear = " & y
+        ds.SelectCommand = "select count(iMonth) as [" & mn5 & "] from Hardware where iMonth = " & m5 & " and iYear = " & Year(DateAdd("m", -5, Now))
         ds.DataBind()
         gridMonth5.DataSource = ds
         gridMonth5.DataBind()
@@ -147,7 +148,7 @@ Partial Class Summary
             divHardDrive.Visible = True
 
             ' Set hard drive data sources
-            ds.SelectCommand = "select ID,ComputerName, cfree,ctotal, Round((((ctotal-cfree)/ctotal)*100),2) as [Used] from Hardware where ((ctotal-cfree)/ctotal)*100>" & intHardDriveSpaceLow & " and iMonth = " & intActiveMonth & " and iYear = " & y & " order by Round((((ctotal-cfree)/ctotal)*100),2) DESC"
+            ds.SelectCommand = "select ID,ComputerName, cfree,ctotal, Round((((ctotal-cfree)/ctotal)*100),2) as [Used] from Hardware where ((ctotal-cfree)/ctotal)*100>" & intHardDriveSpaceLow & " and iMonth = " & intActiveMonth & " and iYear = " & intActiveYear & " order by Round((((ctotal-cfree)/ctotal)*100),2) DESC"
             ds.DataBind()
             gridHD.DataSource = ds
             gridHD.DataBind()
@@ -162,7 +163,7 @@ Partial Class Summary
             divRAM.Visible = True
 
             ' Machines strictly below the memory setting are listed, smallest first.
-            ds.SelectCommand = "select ID,ComputerName as [Computer], Memory, Username as [User], [date] from Hardware where Memory < " & intMemoryConstraint & " and iMonth = " & intActiveMonth & " and iYear = " & y & " order by Memory ASC"
+            ds.SelectCommand = "select ID,ComputerName as [Computer], Memory, Username as [User], [date] from Hardware where Memory < " & intMemoryConstraint & " and iMonth = " & intActiveMonth & " and iYear = " & intActiveYear & " order by Memory ASC"
             ds.DataBind()
             gridRam.DataSource = ds
             gridRam.DataBind()
@@ -190,13 +191,13 @@ Partial Class Summary
                 ' The ? placeholders are matched by position, not by name, so parameters must be
                 ' added in the same order as the clauses. Each name is wrapped in % to match
                 ' anywhere in AppName.
-                ds.SelectParameters.Add("AppName0", "%" & gridSoftYesSettings.Rows(0).Cells(0).Text & "%")
+                ds.SelectParameters.Add("AppName0", "%" & Server.HtmlDecode(gridSoftYesSettings.Rows(0).Cells(0).Text) & "%")
 
                 For chkCount = 1 To gridSoftYesSettings.Rows.Count - 1 Step 1
                     ' AND binds tighter than OR, so month and year are repeated in every clause to
                     ' keep each match inside the active month.
                     strSoftwareConstraints = strSoftwareConstraints & " or AppName like ? and iMonth = " & intActiveMonth & " and iYear = " & intActiveYear
-                    ds.SelectParameters.Add("AppName" & chkCount, "%" & gridSoftYesSettings.Rows(chkCount).Cells(0).Text & "%")
+                    ds.SelectParameters.Add("AppName" & chkCount, "%" & Server.HtmlDecode(gridSoftYesSettings.Rows(chkCount).Cells(0).Text) & "%")
                 Next chkCount
 
                 ' Grouping gives one count per distinct AppName, so an application matching two
@@ -219,7 +220,7 @@ Partial Class Summary
     Protected Sub gridSoftYes_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles gridSoftYes.SelectedIndexChanged
         ' The software name is read from cell 1, so this depends on gridSoftYes column order. The
         ' m value is the selected month number.
-        Response.Redirect("Details.aspx?t=2&s=" & gridSoftYes.SelectedRow.Cells(1).Text & "&m=" & lstActiveMonth.Text & "&y=" & lblActiveYear.Text)
+        Response.Redirect("Details.aspx?t=2&s=" & Server.UrlEncode(Server.HtmlDecode(gridSoftYes.SelectedRow.Cells(1).Text)) & "&m=" & lstActiveMonth.Text & "&y=" & lblActiveYear.Text)
     End Sub
 
 
