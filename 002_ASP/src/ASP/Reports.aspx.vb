@@ -45,16 +45,16 @@ Public Class reports_aspx
         End Get
     End Property
 
-    Private Function __BuildControl__control3() As HtmlTitle
+    Private Function __BuildControlTitle() As HtmlTitle
         Dim title As New HtmlTitle()
         Dim parser As IParserAccessor = title
         parser.AddParsedSubObject(New LiteralControl("Computer Reporter - Reports"))
         Return title
     End Function
 
-    Private Function __BuildControl__control2() As HtmlHead
+    Private Function __BuildControlHead() As HtmlHead
         Dim head As New HtmlHead("head")
-        Dim title As HtmlTitle = Me.__BuildControl__control3()
+        Dim title As HtmlTitle = Me.__BuildControlTitle()
         Dim parser As IParserAccessor = head
         parser.AddParsedSubObject(title)
         ' Emits a slice of the string resource set in FrameworkInitialize as (offset, length). The
@@ -64,7 +64,7 @@ Public Class reports_aspx
         Return head
     End Function
 
-    Private Function __BuildControl__control5() As ListItem
+    Private Function __BuildSrchCri1SelectField() As ListItem
         Dim item As New ListItem()
         ' The empty value marks the placeholder, so posting it means no search field was chosen.
         ' In a one-row select with nothing marked selected, the browser submits the first option,
@@ -74,14 +74,14 @@ Public Class reports_aspx
         Return item
     End Function
 
-    Private Function __BuildControl__control6() As ListItem
+    Private Function __BuildSrchCri1ComputerName() As ListItem
         Dim item As New ListItem()
         item.Value = "ComputerName"
         item.Text = "Computer Name"
         Return item
     End Function
 
-    Private Function __BuildControl__control7() As ListItem
+    Private Function __BuildSrchCri1Username() As ListItem
         Dim item As New ListItem()
         ' No Value is set, so ListItem.Value falls back to the Text and this item posts
         ' "Username". The same applies to Manufacturer, Model and Contains.
@@ -89,68 +89,68 @@ Public Class reports_aspx
         Return item
     End Function
 
-    Private Function __BuildControl__control8() As ListItem
+    Private Function __BuildSrchCri1Manufacturer() As ListItem
         Dim item As New ListItem()
         item.Text = "Manufacturer"
         Return item
     End Function
 
-    Private Function __BuildControl__control9() As ListItem
+    Private Function __BuildSrchCri1Model() As ListItem
         Dim item As New ListItem()
         item.Text = "Model"
         Return item
     End Function
 
-    Private Function __BuildControl__control10() As ListItem
+    Private Function __BuildSrchCri1OU() As ListItem
         Dim item As New ListItem()
         item.Value = "OU"
         item.Text = "Organizational Unit"
         Return item
     End Function
 
-    Private Function __BuildControl__control11() As ListItem
+    Private Function __BuildSrchCri1OS() As ListItem
         Dim item As New ListItem()
         item.Value = "OS"
         item.Text = "Operating System"
         Return item
     End Function
 
-    Private Function __BuildControl__control12() As ListItem
+    Private Function __BuildSrchCri1SP() As ListItem
         Dim item As New ListItem()
         item.Value = "SP"
         item.Text = "Service Pack"
         Return item
     End Function
 
-    Private Function __BuildControl__control13() As ListItem
+    Private Function __BuildSrchCri1CpuSpeed() As ListItem
         Dim item As New ListItem()
         item.Value = "CpuSpeed"
         item.Text = "CPU Speed"
         Return item
     End Function
 
-    Private Function __BuildControl__control14() As ListItem
+    Private Function __BuildSrchCri1Memory() As ListItem
         Dim item As New ListItem()
         item.Value = "Memory"
         item.Text = "Memory"
         Return item
     End Function
 
-    Private Function __BuildControl__control15() As ListItem
+    Private Function __BuildSrchCri1Nic1() As ListItem
         Dim item As New ListItem()
         item.Value = "nic1"
         item.Text = "IP Address"
         Return item
     End Function
 
-    Private Function __BuildControl__control16() As ListItem
+    Private Function __BuildSrchCri1Mac1() As ListItem
         Dim item As New ListItem()
         item.Value = "mac1"
         item.Text = "Mac Address"
         Return item
     End Function
 
-    Private Function __BuildControl__control17() As ListItem
+    Private Function __BuildSrchCri1AppName() As ListItem
         Dim item As New ListItem()
         item.Value = "AppName"
         item.Text = "Software Name"
@@ -160,20 +160,20 @@ Public Class reports_aspx
     ''' <summary>
     ''' Add order is both display order and item index. The placeholder must stay at index 0.
     ''' </summary>
-    Private Sub __BuildControl__control4(ByVal __ctrl As ListItemCollection)
-        __ctrl.Add(Me.__BuildControl__control5())
-        __ctrl.Add(Me.__BuildControl__control6())
-        __ctrl.Add(Me.__BuildControl__control7())
-        __ctrl.Add(Me.__BuildControl__control8())
-        __ctrl.Add(Me.__BuildControl__control9())
-        __ctrl.Add(Me.__BuildControl__control10())
-        __ctrl.Add(Me.__BuildControl__control11())
-        __ctrl.Add(Me.__BuildControl__control12())
-        __ctrl.Add(Me.__BuildControl__control13())
-        __ctrl.Add(Me.__BuildControl__control14())
-        __ctrl.Add(Me.__BuildControl__control15())
-        __ctrl.Add(Me.__BuildControl__control16())
-        __ctrl.Add(Me.__BuildControl__control17())
+    Private Sub __BuildSrchCri1Items(ByVal items As ListItemCollection)
+        items.Add(Me.__BuildSrchCri1SelectField())
+        items.Add(Me.__BuildSrchCri1ComputerName())
+        items.Add(Me.__BuildSrchCri1Username())
+        items.Add(Me.__BuildSrchCri1Manufacturer())
+        items.Add(Me.__BuildSrchCri1Model())
+        items.Add(Me.__BuildSrchCri1OU())
+        items.Add(Me.__BuildSrchCri1OS())
+        items.Add(Me.__BuildSrchCri1SP())
+        items.Add(Me.__BuildSrchCri1CpuSpeed())
+        items.Add(Me.__BuildSrchCri1Memory())
+        items.Add(Me.__BuildSrchCri1Nic1())
+        items.Add(Me.__BuildSrchCri1Mac1())
+        items.Add(Me.__BuildSrchCri1AppName())
     End Sub
 
     Private Function __BuildControllstSrchCri1() As ListBox
@@ -188,11 +188,11 @@ Public Class reports_aspx
         ' With Rows = 1 the list box renders as a single-line select and allows one selection.
         control.Rows = 1
         control.Font.Size = FontUnit.XSmall
-        Me.__BuildControl__control4(control.Items)
+        Me.__BuildSrchCri1Items(control.Items)
         Return control
     End Function
 
-    Private Function __BuildControl__control19() As ListItem
+    Private Function __BuildSrchHow1Contains() As ListItem
         Dim item As New ListItem()
         ' As the first item in a one-row select, Contains is what gets posted when the user picks
         ' nothing.
@@ -200,48 +200,48 @@ Public Class reports_aspx
         Return item
     End Function
 
-    Private Function __BuildControl__control20() As ListItem
+    Private Function __BuildSrchHow1StartsWith() As ListItem
         Dim item As New ListItem()
         item.Value = "StartsWith"
         item.Text = "Starts With"
         Return item
     End Function
 
-    Private Function __BuildControl__control21() As ListItem
+    Private Function __BuildSrchHow1EndsWith() As ListItem
         Dim item As New ListItem()
         item.Value = "EndsWith"
         item.Text = "End With"
         Return item
     End Function
 
-    Private Function __BuildControl__control22() As ListItem
+    Private Function __BuildSrchHow1Equals() As ListItem
         Dim item As New ListItem()
         item.Value = "Equals"
         item.Text = "Equals"
         Return item
     End Function
 
-    Private Function __BuildControl__control23() As ListItem
+    Private Function __BuildSrchHow1GreaterThan() As ListItem
         Dim item As New ListItem()
         item.Value = "GreaterThan"
         item.Text = "Greater Than"
         Return item
     End Function
 
-    Private Function __BuildControl__control24() As ListItem
+    Private Function __BuildSrchHow1LessThan() As ListItem
         Dim item As New ListItem()
         item.Value = "LessThan"
         item.Text = "Less Than"
         Return item
     End Function
 
-    Private Sub __BuildControl__control18(ByVal __ctrl As ListItemCollection)
-        __ctrl.Add(Me.__BuildControl__control19())
-        __ctrl.Add(Me.__BuildControl__control20())
-        __ctrl.Add(Me.__BuildControl__control21())
-        __ctrl.Add(Me.__BuildControl__control22())
-        __ctrl.Add(Me.__BuildControl__control23())
-        __ctrl.Add(Me.__BuildControl__control24())
+    Private Sub __BuildSrchHow1Items(ByVal items As ListItemCollection)
+        items.Add(Me.__BuildSrchHow1Contains())
+        items.Add(Me.__BuildSrchHow1StartsWith())
+        items.Add(Me.__BuildSrchHow1EndsWith())
+        items.Add(Me.__BuildSrchHow1Equals())
+        items.Add(Me.__BuildSrchHow1GreaterThan())
+        items.Add(Me.__BuildSrchHow1LessThan())
     End Sub
 
     Private Function __BuildControllstSrchHow1() As ListBox
@@ -251,7 +251,7 @@ Public Class reports_aspx
         control.ID = "lstSrchHow1"
         control.Rows = 1
         control.Font.Size = FontUnit.XSmall
-        Me.__BuildControl__control18(control.Items)
+        Me.__BuildSrchHow1Items(control.Items)
         Return control
     End Function
 
@@ -305,14 +305,14 @@ Public Class reports_aspx
         Return control
     End Function
 
-    Private Sub __BuildControl__control25(ByVal __ctrl As TableItemStyle)
-        __ctrl.BackColor = System.Drawing.Color.LightSteelBlue
+    Private Sub __BuildCalStartSelectedDayStyle(ByVal style As TableItemStyle)
+        style.BackColor = System.Drawing.Color.LightSteelBlue
     End Sub
 
-    Private Sub __BuildControl__control26(ByVal __ctrl As TableItemStyle)
-        __ctrl.BackColor = System.Drawing.SystemColors.Highlight
-        __ctrl.Font.Bold = True
-        __ctrl.ForeColor = System.Drawing.Color.White
+    Private Sub __BuildCalStartTitleStyle(ByVal style As TableItemStyle)
+        style.BackColor = System.Drawing.SystemColors.Highlight
+        style.Font.Bold = True
+        style.ForeColor = System.Drawing.Color.White
     End Sub
 
     Private Function __BuildControlCalStart() As Calendar
@@ -326,19 +326,19 @@ Public Class reports_aspx
         ' code sets Visible to True on a postback.
         control.Visible = False
         control.Font.Size = FontUnit.Small
-        Me.__BuildControl__control25(control.SelectedDayStyle)
-        Me.__BuildControl__control26(control.TitleStyle)
+        Me.__BuildCalStartSelectedDayStyle(control.SelectedDayStyle)
+        Me.__BuildCalStartTitleStyle(control.TitleStyle)
         Return control
     End Function
 
-    Private Sub __BuildControl__control27(ByVal __ctrl As TableItemStyle)
-        __ctrl.BackColor = System.Drawing.Color.LightSteelBlue
+    Private Sub __BuildCalEndSelectedDayStyle(ByVal style As TableItemStyle)
+        style.BackColor = System.Drawing.Color.LightSteelBlue
     End Sub
 
-    Private Sub __BuildControl__control28(ByVal __ctrl As TableItemStyle)
-        __ctrl.BackColor = System.Drawing.SystemColors.Highlight
-        __ctrl.Font.Bold = True
-        __ctrl.ForeColor = System.Drawing.Color.White
+    Private Sub __BuildCalEndTitleStyle(ByVal style As TableItemStyle)
+        style.BackColor = System.Drawing.SystemColors.Highlight
+        style.Font.Bold = True
+        style.ForeColor = System.Drawing.Color.White
     End Sub
 
     Private Function __BuildControlCalEnd() As Calendar
@@ -350,19 +350,19 @@ Public Class reports_aspx
         control.Width = New Unit(104.0R, UnitType.Pixel)
         control.Visible = False
         control.Font.Size = FontUnit.Small
-        Me.__BuildControl__control27(control.SelectedDayStyle)
-        Me.__BuildControl__control28(control.TitleStyle)
+        Me.__BuildCalEndSelectedDayStyle(control.SelectedDayStyle)
+        Me.__BuildCalEndTitleStyle(control.TitleStyle)
         Return control
     End Function
 
-    Private Function __BuildControl__control30() As ListItem
+    Private Function __BuildSeparateSelectField() As ListItem
         Dim item As New ListItem()
         item.Value = ""
         item.Text = "Select Field"
         Return item
     End Function
 
-    Private Function __BuildControl__control31() As ListItem
+    Private Function __BuildSeparateDescription() As ListItem
         Dim item As New ListItem()
         ' The value has no outer brackets. Wrapped in [ and ] it reads [Hardware].[Description], a
         ' table-qualified identifier. Keep the same shape for the other items in this list.
@@ -371,41 +371,41 @@ Public Class reports_aspx
         Return item
     End Function
 
-    Private Function __BuildControl__control32() As ListItem
+    Private Function __BuildSeparateOU() As ListItem
         Dim item As New ListItem()
         item.Value = "Hardware].[OU"
         item.Text = "Organizational Unit"
         Return item
     End Function
 
-    Private Function __BuildControl__control33() As ListItem
+    Private Function __BuildSeparateOS() As ListItem
         Dim item As New ListItem()
         item.Value = "Hardware].[OS"
         item.Text = "Operating System"
         Return item
     End Function
 
-    Private Function __BuildControl__control34() As ListItem
+    Private Function __BuildSeparateComputerName() As ListItem
         Dim item As New ListItem()
         item.Value = "Hardware].[ComputerName"
         item.Text = "Computer Name"
         Return item
     End Function
 
-    Private Function __BuildControl__control35() As ListItem
+    Private Function __BuildSeparateUsername() As ListItem
         Dim item As New ListItem()
         item.Value = "Hardware].[Username"
         item.Text = "Username"
         Return item
     End Function
 
-    Private Sub __BuildControl__control29(ByVal __ctrl As ListItemCollection)
-        __ctrl.Add(Me.__BuildControl__control30())
-        __ctrl.Add(Me.__BuildControl__control31())
-        __ctrl.Add(Me.__BuildControl__control32())
-        __ctrl.Add(Me.__BuildControl__control33())
-        __ctrl.Add(Me.__BuildControl__control34())
-        __ctrl.Add(Me.__BuildControl__control35())
+    Private Sub __BuildSeparateItems(ByVal items As ListItemCollection)
+        items.Add(Me.__BuildSeparateSelectField())
+        items.Add(Me.__BuildSeparateDescription())
+        items.Add(Me.__BuildSeparateOU())
+        items.Add(Me.__BuildSeparateOS())
+        items.Add(Me.__BuildSeparateComputerName())
+        items.Add(Me.__BuildSeparateUsername())
     End Sub
 
     Private Function __BuildControllstSeparate() As ListBox
@@ -415,7 +415,7 @@ Public Class reports_aspx
         control.ID = "lstSeparate"
         control.Rows = 1
         control.Font.Size = FontUnit.XSmall
-        Me.__BuildControl__control29(control.Items)
+        Me.__BuildSeparateItems(control.Items)
         Return control
     End Function
 
@@ -433,7 +433,7 @@ Public Class reports_aspx
         Return control
     End Function
 
-    Private Function __BuildControl__control37() As ListItem
+    Private Function __BuildDisplay1ComputerName() As ListItem
         Dim item As New ListItem()
         item.Value = "ComputerName"
         ' Selected only sets the first-render state. On a postback, the posted checkbox values
@@ -444,38 +444,38 @@ Public Class reports_aspx
         Return item
     End Function
 
-    Private Function __BuildControl__control38() As ListItem
+    Private Function __BuildDisplay1Username() As ListItem
         Dim item As New ListItem()
         item.Selected = True
         item.Text = "Username"
         Return item
     End Function
 
-    Private Function __BuildControl__control39() As ListItem
+    Private Function __BuildDisplay1Manufacturer() As ListItem
         Dim item As New ListItem()
         item.Text = "Manufacturer"
         Return item
     End Function
 
-    Private Function __BuildControl__control40() As ListItem
+    Private Function __BuildDisplay1Model() As ListItem
         Dim item As New ListItem()
         item.Text = "Model"
         Return item
     End Function
 
-    Private Function __BuildControl__control41() As ListItem
+    Private Function __BuildDisplay1OU() As ListItem
         Dim item As New ListItem()
         item.Value = "OU"
         item.Text = "Organizational Unit"
         Return item
     End Function
 
-    Private Sub __BuildControl__control36(ByVal __ctrl As ListItemCollection)
-        __ctrl.Add(Me.__BuildControl__control37())
-        __ctrl.Add(Me.__BuildControl__control38())
-        __ctrl.Add(Me.__BuildControl__control39())
-        __ctrl.Add(Me.__BuildControl__control40())
-        __ctrl.Add(Me.__BuildControl__control41())
+    Private Sub __BuildDisplay1Items(ByVal items As ListItemCollection)
+        items.Add(Me.__BuildDisplay1ComputerName())
+        items.Add(Me.__BuildDisplay1Username())
+        items.Add(Me.__BuildDisplay1Manufacturer())
+        items.Add(Me.__BuildDisplay1Model())
+        items.Add(Me.__BuildDisplay1OU())
     End Sub
 
     Private Function __BuildControlchkDisplay1() As CheckBoxList
@@ -486,11 +486,11 @@ Public Class reports_aspx
         control.CellPadding = 0
         control.CellSpacing = 0
         control.Font.Size = FontUnit.Smaller
-        Me.__BuildControl__control36(control.Items)
+        Me.__BuildDisplay1Items(control.Items)
         Return control
     End Function
 
-    Private Function __BuildControl__control43() As ListItem
+    Private Function __BuildDisplay2OS() As ListItem
         Dim item As New ListItem()
         item.Value = "OS"
         item.Selected = True
@@ -498,40 +498,40 @@ Public Class reports_aspx
         Return item
     End Function
 
-    Private Function __BuildControl__control44() As ListItem
+    Private Function __BuildDisplay2SP() As ListItem
         Dim item As New ListItem()
         item.Value = "OSsp"
         item.Text = "OS Service Pack"
         Return item
     End Function
 
-    Private Function __BuildControl__control45() As ListItem
+    Private Function __BuildDisplay2CpuSpeed() As ListItem
         Dim item As New ListItem()
         item.Value = "CPUSpeed"
         item.Text = "CPU Speed"
         Return item
     End Function
 
-    Private Function __BuildControl__control46() As ListItem
+    Private Function __BuildDisplay2Memory() As ListItem
         Dim item As New ListItem()
         item.Value = "Memory"
         item.Text = "RAM"
         Return item
     End Function
 
-    Private Function __BuildControl__control47() As ListItem
+    Private Function __BuildDisplay2Description() As ListItem
         Dim item As New ListItem()
         item.Value = "BiosSerial"
         item.Text = "Description"
         Return item
     End Function
 
-    Private Sub __BuildControl__control42(ByVal __ctrl As ListItemCollection)
-        __ctrl.Add(Me.__BuildControl__control43())
-        __ctrl.Add(Me.__BuildControl__control44())
-        __ctrl.Add(Me.__BuildControl__control45())
-        __ctrl.Add(Me.__BuildControl__control46())
-        __ctrl.Add(Me.__BuildControl__control47())
+    Private Sub __BuildDisplay2Items(ByVal items As ListItemCollection)
+        items.Add(Me.__BuildDisplay2OS())
+        items.Add(Me.__BuildDisplay2SP())
+        items.Add(Me.__BuildDisplay2CpuSpeed())
+        items.Add(Me.__BuildDisplay2Memory())
+        items.Add(Me.__BuildDisplay2Description())
     End Sub
 
     Private Function __BuildControlchkDisplay2() As CheckBoxList
@@ -542,18 +542,18 @@ Public Class reports_aspx
         control.CellPadding = 0
         control.CellSpacing = 0
         control.Font.Size = FontUnit.Smaller
-        Me.__BuildControl__control42(control.Items)
+        Me.__BuildDisplay2Items(control.Items)
         Return control
     End Function
 
-    Private Function __BuildControl__control49() As ListItem
+    Private Function __BuildDisplay3DiskUsage() As ListItem
         Dim item As New ListItem()
         item.Value = "DiskUsage"
         item.Text = "Disk Usage"
         Return item
     End Function
 
-    Private Function __BuildControl__control50() As ListItem
+    Private Function __BuildDisplay3Nic1() As ListItem
         Dim item As New ListItem()
         item.Value = "Nic1"
         item.Selected = True
@@ -561,21 +561,21 @@ Public Class reports_aspx
         Return item
     End Function
 
-    Private Function __BuildControl__control51() As ListItem
+    Private Function __BuildDisplay3Mac1() As ListItem
         Dim item As New ListItem()
         item.Value = "Mac1"
         item.Text = "Mac Address"
         Return item
     End Function
 
-    Private Function __BuildControl__control52() As ListItem
+    Private Function __BuildDisplay3AppName() As ListItem
         Dim item As New ListItem()
         item.Value = "SoftwareName"
         item.Text = "Software Names"
         Return item
     End Function
 
-    Private Function __BuildControl__control53() As ListItem
+    Private Function __BuildDisplay3Date() As ListItem
         Dim item As New ListItem()
         item.Selected = True
         item.Value = "date"
@@ -583,12 +583,12 @@ Public Class reports_aspx
         Return item
     End Function
 
-    Private Sub __BuildControl__control48(ByVal __ctrl As ListItemCollection)
-        __ctrl.Add(Me.__BuildControl__control49())
-        __ctrl.Add(Me.__BuildControl__control50())
-        __ctrl.Add(Me.__BuildControl__control51())
-        __ctrl.Add(Me.__BuildControl__control52())
-        __ctrl.Add(Me.__BuildControl__control53())
+    Private Sub __BuildDisplay3Items(ByVal items As ListItemCollection)
+        items.Add(Me.__BuildDisplay3DiskUsage())
+        items.Add(Me.__BuildDisplay3Nic1())
+        items.Add(Me.__BuildDisplay3Mac1())
+        items.Add(Me.__BuildDisplay3AppName())
+        items.Add(Me.__BuildDisplay3Date())
     End Sub
 
     Private Function __BuildControlchkDisplay3() As CheckBoxList
@@ -600,7 +600,7 @@ Public Class reports_aspx
         control.CellSpacing = 0
         control.Font.Size = FontUnit.Smaller
         control.Width = New Unit(112.0R, UnitType.Pixel)
-        Me.__BuildControl__control48(control.Items)
+        Me.__BuildDisplay3Items(control.Items)
         Return control
     End Function
 
@@ -765,15 +765,15 @@ Public Class reports_aspx
         Return form
     End Function
 
-    Private Sub __BuildControlTree(ByVal __ctrl As reports_aspx)
+    Private Sub __BuildControlTree(ByVal page As reports_aspx)
         ' Culture is set before any control is built, so anything created afterwards sees the
         ' request culture.
         Me.InitializeCulture()
-        Dim parser As IParserAccessor = __ctrl
+        Dim parser As IParserAccessor = page
         ' The doctype and html tag are written as literals ahead of the head, so they come first
         ' in the output.
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"" >" & vbCrLf))
-        Dim head As HtmlHead = Me.__BuildControl__control2()
+        Dim head As HtmlHead = Me.__BuildControlHead()
         parser.AddParsedSubObject(head)
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    "))
         Dim form As HtmlForm = Me.__BuildControlfrmSearch()
