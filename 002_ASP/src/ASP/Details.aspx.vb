@@ -38,16 +38,16 @@ Namespace ASP
             End Get
         End Property
 
-        Private Function __BuildControl__control3() As HtmlTitle
+        Private Function __BuildControlTitle() As HtmlTitle
             Dim title As New HtmlTitle()
             Dim parser As IParserAccessor = title
             parser.AddParsedSubObject(New LiteralControl("Computer Reporter - View Details"))
             Return title
         End Function
 
-        Private Function __BuildControl__control2() As HtmlHead
+        Private Function __BuildControlHead() As HtmlHead
             Dim head As New HtmlHead("head")
-            Dim title As HtmlTitle = __BuildControl__control3()
+            Dim title As HtmlTitle = __BuildControlTitle()
             Dim parser As IParserAccessor = head
             parser.AddParsedSubObject(title)
             ' The arguments locate a block of static markup inside the string resource read in the
@@ -92,10 +92,10 @@ Namespace ASP
             Return ctrl
         End Function
 
-        Private Sub __BuildControl__control4(ByVal __ctrl As TableItemStyle)
-            __ctrl.BackColor = Color.SteelBlue
-            __ctrl.Font.Bold = True
-            __ctrl.ForeColor = Color.White
+        Private Sub __BuildHardwareFieldHeaderStyle(ByVal style As TableItemStyle)
+            style.BackColor = Color.SteelBlue
+            style.Font.Bold = True
+            style.ForeColor = Color.White
         End Sub
 
         Private Function __BuildControllistHardware() As DetailsView
@@ -107,21 +107,21 @@ Namespace ASP
             ctrl.Height = New Unit(50.0R, UnitType.Pixel)
             ' Only the field header cells get the blue style; the data rows keep their default
             ' look.
-            __BuildControl__control4(ctrl.FieldHeaderStyle)
+            __BuildHardwareFieldHeaderStyle(ctrl.FieldHeaderStyle)
             Return ctrl
         End Function
 
-        Private Sub __BuildControl__control5(ByVal __ctrl As TableItemStyle)
-            __ctrl.BackColor = Color.SteelBlue
-            __ctrl.ForeColor = Color.White
+        Private Sub __BuildSoftHeaderStyle(ByVal style As TableItemStyle)
+            style.BackColor = Color.SteelBlue
+            style.ForeColor = Color.White
         End Sub
 
-        Private Sub __BuildControl__control6(ByVal __ctrl As TableItemStyle)
-            __ctrl.BorderStyle = BorderStyle.Solid
+        Private Sub __BuildSoftAlternatingRowStyle(ByVal style As TableItemStyle)
+            style.BorderStyle = BorderStyle.Solid
         End Sub
 
-        Private Sub __BuildControl__control7(ByVal __ctrl As TableItemStyle)
-            __ctrl.Wrap = False
+        Private Sub __BuildSoftRowStyle(ByVal style As TableItemStyle)
+            style.Wrap = False
         End Sub
 
         Private Function __BuildControlgridSoft() As GridView
@@ -134,34 +134,34 @@ Namespace ASP
             ctrl.CaptionAlign = TableCaptionAlign.Top
             ctrl.CellPadding = 1
             ctrl.Font.Size = FontUnit.Smaller
-            __BuildControl__control5(ctrl.HeaderStyle)
-            __BuildControl__control6(ctrl.AlternatingRowStyle)
-            __BuildControl__control7(ctrl.RowStyle)
+            __BuildSoftHeaderStyle(ctrl.HeaderStyle)
+            __BuildSoftAlternatingRowStyle(ctrl.AlternatingRowStyle)
+            __BuildSoftRowStyle(ctrl.RowStyle)
             Return ctrl
         End Function
 
-        Private Function __BuildControl__control9() As BoundField
+        Private Function __BuildMonthCheckCpuIDField() As BoundField
             Dim field As New BoundField()
             field.DataField = "CpuID"
             Return field
         End Function
 
-        Private Sub __BuildControl__control8(ByVal __ctrl As DataControlFieldCollection)
-            Dim field As BoundField = __BuildControl__control9()
-            __ctrl.Add(field)
+        Private Sub __BuildMonthCheckColumns(ByVal columns As DataControlFieldCollection)
+            Dim field As BoundField = __BuildMonthCheckCpuIDField()
+            columns.Add(field)
         End Sub
 
-        Private Sub __BuildControl__control10(ByVal __ctrl As TableItemStyle)
-            __ctrl.Wrap = False
+        Private Sub __BuildMonthCheckRowStyle(ByVal style As TableItemStyle)
+            style.Wrap = False
         End Sub
 
-        Private Sub __BuildControl__control11(ByVal __ctrl As TableItemStyle)
-            __ctrl.BackColor = Color.SteelBlue
-            __ctrl.ForeColor = Color.White
+        Private Sub __BuildMonthCheckHeaderStyle(ByVal style As TableItemStyle)
+            style.BackColor = Color.SteelBlue
+            style.ForeColor = Color.White
         End Sub
 
-        Private Sub __BuildControl__control12(ByVal __ctrl As TableItemStyle)
-            __ctrl.BorderStyle = BorderStyle.Solid
+        Private Sub __BuildMonthCheckAlternatingRowStyle(ByVal style As TableItemStyle)
+            style.BorderStyle = BorderStyle.Solid
         End Sub
 
         Private Function __BuildControlgridMonthCheck() As GridView
@@ -179,10 +179,10 @@ Namespace ASP
             ' This grid has only the CpuID column and stays hidden unless page code shows it. Any
             ' data bound to it must contain a CpuID field, or binding throws.
             ctrl.Visible = False
-            __BuildControl__control8(ctrl.Columns)
-            __BuildControl__control10(ctrl.RowStyle)
-            __BuildControl__control11(ctrl.HeaderStyle)
-            __BuildControl__control12(ctrl.AlternatingRowStyle)
+            __BuildMonthCheckColumns(ctrl.Columns)
+            __BuildMonthCheckRowStyle(ctrl.RowStyle)
+            __BuildMonthCheckHeaderStyle(ctrl.HeaderStyle)
+            __BuildMonthCheckAlternatingRowStyle(ctrl.AlternatingRowStyle)
             Return ctrl
         End Function
 
@@ -271,22 +271,22 @@ Namespace ASP
             Return ctrl
         End Function
 
-        Private Sub __BuildControl__control13(ByVal __ctrl As TableItemStyle)
-            __ctrl.BackColor = Color.SteelBlue
-            __ctrl.ForeColor = Color.White
+        Private Sub __BuildSoftListHeaderStyle(ByVal style As TableItemStyle)
+            style.BackColor = Color.SteelBlue
+            style.ForeColor = Color.White
         End Sub
 
-        Private Sub __BuildControl__control14(ByVal __ctrl As TableItemStyle)
-            __ctrl.BorderStyle = BorderStyle.Solid
-            __ctrl.BackColor = Color.LightSteelBlue
+        Private Sub __BuildSoftListAlternatingRowStyle(ByVal style As TableItemStyle)
+            style.BorderStyle = BorderStyle.Solid
+            style.BackColor = Color.LightSteelBlue
         End Sub
 
-        Private Sub __BuildControl__control15(ByVal __ctrl As TableItemStyle)
-            __ctrl.HorizontalAlign = HorizontalAlign.Center
-            __ctrl.Wrap = False
+        Private Sub __BuildSoftListRowStyle(ByVal style As TableItemStyle)
+            style.HorizontalAlign = HorizontalAlign.Center
+            style.Wrap = False
         End Sub
 
-        Private Function __BuildControl__control17() As CommandField
+        Private Function __BuildSoftListSelectField() As CommandField
             Dim field As New CommandField()
             field.HeaderText = "View Details"
             field.ShowSelectButton = True
@@ -294,7 +294,7 @@ Namespace ASP
             Return field
         End Function
 
-        Private Function __BuildControl__control18() As BoundField
+        Private Function __BuildSoftListComputerField() As BoundField
             Dim field As New BoundField()
             ' The bound data must expose ComputerName, Username and Date, or the BoundFields throw
             ' during binding.
@@ -303,14 +303,14 @@ Namespace ASP
             Return field
         End Function
 
-        Private Function __BuildControl__control19() As BoundField
+        Private Function __BuildSoftListUserField() As BoundField
             Dim field As New BoundField()
             field.DataField = "Username"
             field.HeaderText = "Last Logged On"
             Return field
         End Function
 
-        Private Function __BuildControl__control20() As BoundField
+        Private Function __BuildSoftListDateField() As BoundField
             Dim field As New BoundField()
             field.DataField = "Date"
             field.HeaderText = "Check-in Time"
@@ -321,15 +321,15 @@ Namespace ASP
         ''' The columns are added in this order: View button, computer, user, check-in time. Code
         ''' that reads cells by index depends on that order.
         ''' </summary>
-        Private Sub __BuildControl__control16(ByVal __ctrl As DataControlFieldCollection)
-            Dim viewField As CommandField = __BuildControl__control17()
-            __ctrl.Add(viewField)
-            Dim computerField As BoundField = __BuildControl__control18()
-            __ctrl.Add(computerField)
-            Dim userField As BoundField = __BuildControl__control19()
-            __ctrl.Add(userField)
-            Dim dateField As BoundField = __BuildControl__control20()
-            __ctrl.Add(dateField)
+        Private Sub __BuildSoftListColumns(ByVal columns As DataControlFieldCollection)
+            Dim viewField As CommandField = __BuildSoftListSelectField()
+            columns.Add(viewField)
+            Dim computerField As BoundField = __BuildSoftListComputerField()
+            columns.Add(computerField)
+            Dim userField As BoundField = __BuildSoftListUserField()
+            columns.Add(userField)
+            Dim dateField As BoundField = __BuildSoftListDateField()
+            columns.Add(dateField)
         End Sub
 
         Private Function __BuildControlgridSoftList() As GridView
@@ -352,10 +352,10 @@ Namespace ASP
             ' With sorting on and no data source control, page code must handle the Sorting event.
             ' Otherwise the GridView throws when a header is clicked.
             ctrl.AllowSorting = True
-            __BuildControl__control13(ctrl.HeaderStyle)
-            __BuildControl__control14(ctrl.AlternatingRowStyle)
-            __BuildControl__control15(ctrl.RowStyle)
-            __BuildControl__control16(ctrl.Columns)
+            __BuildSoftListHeaderStyle(ctrl.HeaderStyle)
+            __BuildSoftListAlternatingRowStyle(ctrl.AlternatingRowStyle)
+            __BuildSoftListRowStyle(ctrl.RowStyle)
+            __BuildSoftListColumns(ctrl.Columns)
             Return ctrl
         End Function
 
@@ -430,15 +430,15 @@ Namespace ASP
             Return ctrl
         End Function
 
-        Private Sub __BuildControlTree(ByVal __ctrl As details_aspx)
+        Private Sub __BuildControlTree(ByVal page As details_aspx)
             ' The culture is set before any control is created, so culture-dependent formatting
             ' uses it from the start.
             InitializeCulture()
             Dim head As HtmlHead
             Dim form As HtmlForm
-            Dim parser As IParserAccessor = __ctrl
+            Dim parser As IParserAccessor = page
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"" >" & vbCrLf))
-            head = __BuildControl__control2()
+            head = __BuildControlHead()
             parser.AddParsedSubObject(head)
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    "))
             form = __BuildControlform1()

@@ -198,19 +198,19 @@ Namespace ASP
             Return ctrl
         End Function
 
-        Private Sub __BuildControlgridSoftYesRowStyle(ByVal __ctrl As TableItemStyle)
-            __ctrl.HorizontalAlign = HorizontalAlign.Center
-            __ctrl.Wrap = False
+        Private Sub __BuildControlgridSoftYesRowStyle(ByVal style As TableItemStyle)
+            style.HorizontalAlign = HorizontalAlign.Center
+            style.Wrap = False
         End Sub
 
-        Private Sub __BuildControlgridSoftYesHeaderStyle(ByVal __ctrl As TableItemStyle)
-            __ctrl.BackColor = System.Drawing.SystemColors.Highlight
-            __ctrl.BorderStyle = BorderStyle.None
-            __ctrl.ForeColor = System.Drawing.Color.White
+        Private Sub __BuildControlgridSoftYesHeaderStyle(ByVal style As TableItemStyle)
+            style.BackColor = System.Drawing.SystemColors.Highlight
+            style.BorderStyle = BorderStyle.None
+            style.ForeColor = System.Drawing.Color.White
         End Sub
 
-        Private Sub __BuildControlgridSoftYesAlternatingRowStyle(ByVal __ctrl As TableItemStyle)
-            __ctrl.BackColor = System.Drawing.Color.LightSteelBlue
+        Private Sub __BuildControlgridSoftYesAlternatingRowStyle(ByVal style As TableItemStyle)
+            style.BackColor = System.Drawing.Color.LightSteelBlue
         End Sub
 
         ''' <summary>
@@ -225,9 +225,9 @@ Namespace ASP
             Return field
         End Function
 
-        Private Sub __BuildControlgridSoftYesColumns(ByVal __ctrl As DataControlFieldCollection)
+        Private Sub __BuildControlgridSoftYesColumns(ByVal columns As DataControlFieldCollection)
             Dim removeField As CommandField = Me.__BuildControlRemoveField()
-            __ctrl.Add(removeField)
+            columns.Add(removeField)
         End Sub
 
         Private Function __BuildControlgridSoftYes() As GridView
@@ -417,13 +417,13 @@ Namespace ASP
             Return ctrl
         End Function
 
-        Private Sub __BuildControlTree(ByVal __ctrl As settings_aspx)
+        Private Sub __BuildControlTree(ByVal page As settings_aspx)
             ' Culture is set before any control is built, so values created during construction
             ' use it.
             Me.InitializeCulture()
             Dim head As HtmlHead
             Dim form As HtmlForm
-            Dim parser As IParserAccessor = __ctrl
+            Dim parser As IParserAccessor = page
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"" >" & vbCrLf))
             head = Me.__BuildControlHead()
             parser.AddParsedSubObject(head)
