@@ -35,9 +35,8 @@ Namespace ASP
 
         Private Function BuildHead() As HtmlHead
             Dim head As New HtmlHead("head")
-            Dim title As HtmlTitle = BuildTitle()
             Dim parser As IParserAccessor = head
-            parser.AddParsedSubObject(title)
+            parser.AddParsedSubObject(BuildTitle())
             parser.AddParsedSubObject(New LiteralControl("  " & vbCrLf))
             Return head
         End Function
@@ -93,13 +92,11 @@ Namespace ASP
             Dim view As New View()
             View1 = view
             view.ID = "View1"
-            Dim grid As GridView
             Dim parser As IParserAccessor = view
             ' The table markup is split around the grid. The opening and closing literals must
             ' stay paired, in this order.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                        <table>" & vbCrLf & "                          <tr>" & vbCrLf & "                            <td>" & vbCrLf & "                                "))
-            grid = BuildGridSummary()
-            parser.AddParsedSubObject(grid)
+            parser.AddParsedSubObject(BuildGridSummary())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                            </td>" & vbCrLf & "                          </tr>" & vbCrLf & "                        </table>" & vbCrLf & "                    "))
             Return view
         End Function
@@ -131,8 +128,7 @@ Namespace ASP
         End Function
 
         Private Sub AddSingleColumns(ByVal columns As DataControlFieldCollection)
-            Dim field As CommandField = BuildViewDetailsField()
-            columns.Add(field)
+            columns.Add(BuildViewDetailsField())
         End Sub
 
         Private Function BuildGridSingle() As GridView
@@ -168,11 +164,9 @@ Namespace ASP
             Dim view As New View()
             View2 = view
             view.ID = "View2"
-            Dim grid As GridView
             Dim parser As IParserAccessor = view
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                        <table>" & vbCrLf & "                          <tr>" & vbCrLf & "                            <td>" & vbCrLf & "                                "))
-            grid = BuildGridSingle()
-            parser.AddParsedSubObject(grid)
+            parser.AddParsedSubObject(BuildGridSingle())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                            </td>" & vbCrLf & "                          </tr>" & vbCrLf & "                        </table>" & vbCrLf & "                    "))
             Return view
         End Function
@@ -183,14 +177,11 @@ Namespace ASP
             multi.ID = "MultiView1"
             ' Views are indexed in the order they are added: View1 is 0 and View2 is 1.
             ' ActiveViewIndex relies on this order, and until it is set, neither view renders.
-            Dim firstView, secondView As View
             Dim parser As IParserAccessor = multi
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                    "))
-            firstView = BuildView1()
-            parser.AddParsedSubObject(firstView)
+            parser.AddParsedSubObject(BuildView1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                    " & vbCrLf & "                    "))
-            secondView = BuildView2()
-            parser.AddParsedSubObject(secondView)
+            parser.AddParsedSubObject(BuildView2())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "                "))
             Return multi
         End Function
@@ -232,26 +223,17 @@ Namespace ASP
             Dim form As New HtmlForm()
             frmSearch = form
             form.ID = "frmSearch"
-            Dim topLabel As Label
-            Dim multi As MultiView
-            Dim sqlBox, orderBox As TextBox
-            Dim settingsGrid As GridView
             Dim parser As IParserAccessor = form
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "              <div>" & vbCrLf & "                <br />" & vbCrLf & "                <table border=""0"">" & vbCrLf & "                  <tr>" & vbCrLf & "                    <td>" & vbCrLf & "                        "))
-            topLabel = BuildLblTop()
-            parser.AddParsedSubObject(topLabel)
+            parser.AddParsedSubObject(BuildLblTop())
             parser.AddParsedSubObject(New LiteralControl("</td>" & vbCrLf & "                  </tr>" & vbCrLf & "                </table>" & vbCrLf & "                "))
-            multi = BuildMultiView1()
-            parser.AddParsedSubObject(multi)
+            parser.AddParsedSubObject(BuildMultiView1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                " & vbCrLf & "                    "))
-            sqlBox = BuildLblSqlStr()
-            parser.AddParsedSubObject(sqlBox)
+            parser.AddParsedSubObject(BuildLblSqlStr())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                    "))
-            orderBox = BuildLblIOrderAsc()
-            parser.AddParsedSubObject(orderBox)
+            parser.AddParsedSubObject(BuildLblIOrderAsc())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            "))
-            settingsGrid = BuildGridAppSettings()
-            parser.AddParsedSubObject(settingsGrid)
+            parser.AddParsedSubObject(BuildGridAppSettings())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    " & vbCrLf & "              </div>" & vbCrLf & "              "))
             Return form
         End Function
@@ -262,17 +244,13 @@ Namespace ASP
         ''' </summary>
         Private Sub BuildControlTree(ByVal page As results_aspx)
             InitializeCulture()
-            Dim head As HtmlHead
-            Dim form As HtmlForm
             Dim parser As IParserAccessor = page
             ' Literals and controls render in the order they are added here, so moving a call
             ' moves its output in the page.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"" >" & vbCrLf))
-            head = BuildHead()
-            parser.AddParsedSubObject(head)
+            parser.AddParsedSubObject(BuildHead())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body >" & vbCrLf & "  "))
-            form = BuildFrmSearch()
-            parser.AddParsedSubObject(form)
+            parser.AddParsedSubObject(BuildFrmSearch())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "        </td>" & vbCrLf & "        <td>" & vbCrLf & "            &nbsp;            " & vbCrLf & "        </td>" & vbCrLf & "      </tr>" & vbCrLf & "    </table>" & vbCrLf & "    " & vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))
         End Sub
 

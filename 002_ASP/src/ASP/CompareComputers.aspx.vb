@@ -39,9 +39,8 @@ Public Class comparecomputers_aspx
 
     Private Function BuildHeadControl() As HtmlHead
         Dim ctl As New HtmlHead("head")
-        Dim title As HtmlTitle = BuildTitleControl()
         Dim parser As IParserAccessor = ctl
-        parser.AddParsedSubObject(title)
+        parser.AddParsedSubObject(BuildTitleControl())
         parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(17423, 340, True))
         Return ctl
     End Function

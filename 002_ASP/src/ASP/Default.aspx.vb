@@ -57,9 +57,8 @@ Public Class default_aspx
 
     Private Function __BuildControlHead() As HtmlHead
         Dim head As New HtmlHead("head")
-        Dim title As HtmlTitle = Me.__BuildControlTitle()
         Dim parser As IParserAccessor = head
-        parser.AddParsedSubObject(title)
+        parser.AddParsedSubObject(Me.__BuildControlTitle())
         ' The two numbers are the offset and length of a slice of the string resource read in the
         ' constructor (342 characters starting at 23375). They must stay in step with that
         ' resource, or the head renders the wrong text.

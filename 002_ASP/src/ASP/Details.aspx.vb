@@ -47,9 +47,8 @@ Namespace ASP
 
         Private Function __BuildControlHead() As HtmlHead
             Dim head As New HtmlHead("head")
-            Dim title As HtmlTitle = __BuildControlTitle()
             Dim parser As IParserAccessor = head
-            parser.AddParsedSubObject(title)
+            parser.AddParsedSubObject(__BuildControlTitle())
             ' The arguments locate a block of static markup inside the string resource read in the
             ' constructor. They only hold while that resource is unchanged. The same applies to
             ' every CreateResourceBasedLiteralControl call.
@@ -147,8 +146,7 @@ Namespace ASP
         End Function
 
         Private Sub __BuildMonthCheckColumns(ByVal columns As DataControlFieldCollection)
-            Dim field As BoundField = __BuildMonthCheckCpuIDField()
-            columns.Add(field)
+            columns.Add(__BuildMonthCheckCpuIDField())
         End Sub
 
         Private Sub __BuildMonthCheckRowStyle(ByVal style As TableItemStyle)
@@ -203,11 +201,9 @@ Namespace ASP
             ' The block, including its link, is hidden until page code sets Visible. Hidden
             ' controls do not render, so the link cannot be clicked until then.
             ctrl.Visible = False
-            Dim link As LinkButton
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(12268, 1585, True))
-            link = __BuildControllnkAllowUpdate()
-            parser.AddParsedSubObject(link)
+            parser.AddParsedSubObject(__BuildControllnkAllowUpdate())
             ' These closing tags end a table opened in the resource markup added before the link.
             ' Edit the two together, or the page markup is left unbalanced.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                    </span>" & vbCrLf & "                                  </td>" & vbCrLf & "                                </tr>" & vbCrLf & "                              </table>" & vbCrLf & "                             "))
@@ -231,11 +227,9 @@ Namespace ASP
             ' Hidden by default, like divAllowUpdate. The Save Record link appears only when page
             ' code shows this block.
             ctrl.Visible = False
-            Dim link As LinkButton
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(13853, 1594, True))
-            link = __BuildControllnkSaveRecord()
-            parser.AddParsedSubObject(link)
+            parser.AddParsedSubObject(__BuildControllnkSaveRecord())
             ' Like the allow-update block, these tags close the table opened in the resource
             ' markup before the Save Record link.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                    </span>" & vbCrLf & "                                  </td>" & vbCrLf & "                                </tr>" & vbCrLf & "                              </table>" & vbCrLf & "                             "))
@@ -246,27 +240,19 @@ Namespace ASP
             Dim ctrl As New View()
             View1 = ctrl
             ctrl.ID = "View1"
-            Dim hardware As DetailsView
-            Dim soft As GridView, monthCheck As GridView
-            Dim allowUpdate As HtmlGenericControl, setUpdate As HtmlGenericControl
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(15447, 274, True))
-            hardware = __BuildControllistHardware()
-            parser.AddParsedSubObject(hardware)
+            parser.AddParsedSubObject(__BuildControllistHardware())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(15721, 283, True))
-            soft = __BuildControlgridSoft()
-            parser.AddParsedSubObject(soft)
+            parser.AddParsedSubObject(__BuildControlgridSoft())
             ' Nothing sits between the software grid and the monthly check-in grid except
             ' whitespace, so the two render next to each other.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                " & vbCrLf & "                                "))
-            monthCheck = __BuildControlgridMonthCheck()
-            parser.AddParsedSubObject(monthCheck)
+            parser.AddParsedSubObject(__BuildControlgridMonthCheck())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(16004, 307, True))
-            allowUpdate = __BuildControldivAllowUpdate()
-            parser.AddParsedSubObject(allowUpdate)
+            parser.AddParsedSubObject(__BuildControldivAllowUpdate())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                             " & vbCrLf & "                             " & vbCrLf & "                         " & vbCrLf & "                              "))
-            setUpdate = __BuildControldivSetUpate()
-            parser.AddParsedSubObject(setUpdate)
+            parser.AddParsedSubObject(__BuildControldivSetUpate())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                             " & vbCrLf & "                             " & vbCrLf & "                          </td>" & vbCrLf & "                      </tr>" & vbCrLf & "                    </table>" & vbCrLf & "                "))
             Return ctrl
         End Function
@@ -322,14 +308,10 @@ Namespace ASP
         ''' that reads cells by index depends on that order.
         ''' </summary>
         Private Sub __BuildSoftListColumns(ByVal columns As DataControlFieldCollection)
-            Dim viewField As CommandField = __BuildSoftListSelectField()
-            columns.Add(viewField)
-            Dim computerField As BoundField = __BuildSoftListComputerField()
-            columns.Add(computerField)
-            Dim userField As BoundField = __BuildSoftListUserField()
-            columns.Add(userField)
-            Dim dateField As BoundField = __BuildSoftListDateField()
-            columns.Add(dateField)
+            columns.Add(__BuildSoftListSelectField())
+            columns.Add(__BuildSoftListComputerField())
+            columns.Add(__BuildSoftListUserField())
+            columns.Add(__BuildSoftListDateField())
         End Sub
 
         Private Function __BuildControlgridSoftList() As GridView
@@ -363,11 +345,9 @@ Namespace ASP
             Dim ctrl As New View()
             View2 = ctrl
             ctrl.ID = "View2"
-            Dim softList As GridView
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "           " & vbCrLf & "                    <table>                        " & vbCrLf & "                        <tr>" & vbCrLf & "                            <td>" & vbCrLf & "                                "))
-            softList = __BuildControlgridSoftList()
-            parser.AddParsedSubObject(softList)
+            parser.AddParsedSubObject(__BuildControlgridSoftList())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                            </td>" & vbCrLf & "                        </tr>                                    " & vbCrLf & "                      </table>" & vbCrLf & "                     " & vbCrLf & "               "))
             Return ctrl
         End Function
@@ -380,14 +360,11 @@ Namespace ASP
             Dim ctrl As New MultiView()
             MultiView1 = ctrl
             ctrl.ID = "MultiView1"
-            Dim firstView As View, secondView As View
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                "))
-            firstView = __BuildControlView1()
-            parser.AddParsedSubObject(firstView)
+            parser.AddParsedSubObject(__BuildControlView1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                "))
-            secondView = __BuildControlView2()
-            parser.AddParsedSubObject(secondView)
+            parser.AddParsedSubObject(__BuildControlView2())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "           "))
             Return ctrl
         End Function
@@ -407,25 +384,17 @@ Namespace ASP
             Dim ctrl As New HtmlForm()
             form1 = ctrl
             ctrl.ID = "form1"
-            Dim title As Label, month As Label, year As Label
-            Dim views As MultiView
-            Dim appSettings As GridView
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(16311, 1112, True))
-            title = __BuildControllblTitle()
-            parser.AddParsedSubObject(title)
+            parser.AddParsedSubObject(__BuildControllblTitle())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                </td>" & vbCrLf & "                <td align=""right"">" & vbCrLf & "                  "))
-            month = __BuildControllblMonth()
-            parser.AddParsedSubObject(month)
+            parser.AddParsedSubObject(__BuildControllblMonth())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                  "))
-            year = __BuildControllblYear()
-            parser.AddParsedSubObject(year)
+            parser.AddParsedSubObject(__BuildControllblYear())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                </td>" & vbCrLf & "              </tr>" & vbCrLf & "            </table>" & vbCrLf & "            <br />" & vbCrLf & "            "))
-            views = __BuildControlMultiView1()
-            parser.AddParsedSubObject(views)
+            parser.AddParsedSubObject(__BuildControlMultiView1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "           <br /><br />" & vbCrLf & vbCrLf & " " & vbCrLf & " " & vbCrLf & vbCrLf & "        </td>" & vbCrLf & "        <td>&nbsp;</td>" & vbCrLf & "      </tr>" & vbCrLf & "    </table>" & vbCrLf & "    "))
-            appSettings = __BuildControlgridAppSettings()
-            parser.AddParsedSubObject(appSettings)
+            parser.AddParsedSubObject(__BuildControlgridAppSettings())
             parser.AddParsedSubObject(New LiteralControl("    " & vbCrLf & "    </div>" & vbCrLf & "    "))
             Return ctrl
         End Function
@@ -434,15 +403,11 @@ Namespace ASP
             ' The culture is set before any control is created, so culture-dependent formatting
             ' uses it from the start.
             InitializeCulture()
-            Dim head As HtmlHead
-            Dim form As HtmlForm
             Dim parser As IParserAccessor = page
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"" >" & vbCrLf))
-            head = __BuildControlHead()
-            parser.AddParsedSubObject(head)
+            parser.AddParsedSubObject(__BuildControlHead())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    "))
-            form = __BuildControlform1()
-            parser.AddParsedSubObject(form)
+            parser.AddParsedSubObject(__BuildControlform1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))
         End Sub
 

@@ -57,9 +57,8 @@ Namespace ASP
 
         Private Function __BuildControlHead() As HtmlHead
             Dim ctrl As HtmlHead = New HtmlHead("head")
-            Dim title As HtmlTitle = Me.__BuildControlTitle()
             Dim parser As IParserAccessor = ctrl
-            parser.AddParsedSubObject(title)
+            parser.AddParsedSubObject(Me.__BuildControlTitle())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(5786, 342, True))
             Return ctrl
         End Function
@@ -121,11 +120,9 @@ Namespace ASP
             ' While hidden, the div and the threshold box inside it are not rendered. No value for
             ' the box is posted until it is shown.
             ctrl.Visible = False
-            Dim levelBox As TextBox
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(6128, 516, True))
-            levelBox = Me.__BuildControltxtHDLevel()
-            parser.AddParsedSubObject(levelBox)
+            parser.AddParsedSubObject(Me.__BuildControltxtHDLevel())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(6644, 260, True))
             Return ctrl
         End Function
@@ -158,11 +155,9 @@ Namespace ASP
             ' Hidden at first, like divHDAlerts. The RAM threshold box is not rendered or posted
             ' while this div is not visible.
             ctrl.Visible = False
-            Dim thresholdBox As TextBox
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(6904, 520, True))
-            thresholdBox = Me.__BuildControltxtRamThreshold()
-            parser.AddParsedSubObject(thresholdBox)
+            parser.AddParsedSubObject(Me.__BuildControltxtRamThreshold())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(7424, 261, True))
             Return ctrl
         End Function
@@ -226,8 +221,7 @@ Namespace ASP
         End Function
 
         Private Sub __BuildControlgridSoftYesColumns(ByVal columns As DataControlFieldCollection)
-            Dim removeField As CommandField = Me.__BuildControlRemoveField()
-            columns.Add(removeField)
+            columns.Add(Me.__BuildControlRemoveField())
         End Sub
 
         Private Function __BuildControlgridSoftYes() As GridView
@@ -259,19 +253,13 @@ Namespace ASP
             ' by default whenever View1 is active.
             divSoftYes = ctrl
             ctrl.ID = "divSoftYes"
-            Dim softwareBox As TextBox
-            Dim addButton As Button
-            Dim softwareGrid As GridView
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(7685, 419, True))
-            softwareBox = Me.__BuildControltxtSoftYes()
-            parser.AddParsedSubObject(softwareBox)
+            parser.AddParsedSubObject(Me.__BuildControltxtSoftYes())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                "))
-            addButton = Me.__BuildControlbtnAddSoftYes()
-            parser.AddParsedSubObject(addButton)
+            parser.AddParsedSubObject(Me.__BuildControlbtnAddSoftYes())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                <br />                            " & vbCrLf & "                                "))
-            softwareGrid = Me.__BuildControlgridSoftYes()
-            parser.AddParsedSubObject(softwareGrid)
+            parser.AddParsedSubObject(Me.__BuildControlgridSoftYes())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                </td>" & vbCrLf & "                              </tr>" & vbCrLf & "                            </table>" & vbCrLf & "                            "))
             Return ctrl
         End Function
@@ -284,31 +272,19 @@ Namespace ASP
             Dim ctrl As View = New View()
             View1 = ctrl
             ctrl.ID = "View1"
-            Dim hdCheck As CheckBox
-            Dim hdDiv As HtmlGenericControl
-            Dim ramCheck As CheckBox
-            Dim ramDiv As HtmlGenericControl
-            Dim softCheck As CheckBox
-            Dim softDiv As HtmlGenericControl
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(8104, 537, True))
-            hdCheck = Me.__BuildControlchkHDAlerts()
-            parser.AddParsedSubObject(hdCheck)
+            parser.AddParsedSubObject(Me.__BuildControlchkHDAlerts())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                              "))
-            hdDiv = Me.__BuildControldivHDAlerts()
-            parser.AddParsedSubObject(hdDiv)
+            parser.AddParsedSubObject(Me.__BuildControldivHDAlerts())
             parser.AddParsedSubObject(New LiteralControl("                                          " & vbCrLf & "                            <br />" & vbCrLf & "                            &nbsp;"))
-            ramCheck = Me.__BuildControlchkRamAlerts()
-            parser.AddParsedSubObject(ramCheck)
+            parser.AddParsedSubObject(Me.__BuildControlchkRamAlerts())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                              "))
-            ramDiv = Me.__BuildControldivRamWarning()
-            parser.AddParsedSubObject(ramDiv)
+            parser.AddParsedSubObject(Me.__BuildControldivRamWarning())
             parser.AddParsedSubObject(New LiteralControl("                                          " & vbCrLf & "                            <br />" & vbCrLf & "                            &nbsp;"))
-            softCheck = Me.__BuildControlchkSoftYes()
-            parser.AddParsedSubObject(softCheck)
+            parser.AddParsedSubObject(Me.__BuildControlchkSoftYes())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                            <br />" & vbCrLf & "                            "))
-            softDiv = Me.__BuildControldivSoftYes()
-            parser.AddParsedSubObject(softDiv)
+            parser.AddParsedSubObject(Me.__BuildControldivSoftYes())
             parser.AddParsedSubObject(New LiteralControl("                      " & vbCrLf & vbCrLf & vbCrLf & "                        </td>" & vbCrLf & "                      </tr>" & vbCrLf & "                    </table>" & vbCrLf & "                "))
             Return ctrl
         End Function
@@ -328,14 +304,11 @@ Namespace ASP
             ' one.
             MultiView1 = ctrl
             ctrl.ID = "MultiView1"
-            Dim firstView, secondView As View
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                "))
-            firstView = Me.__BuildControlView1()
-            parser.AddParsedSubObject(firstView)
+            parser.AddParsedSubObject(Me.__BuildControlView1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                "))
-            secondView = Me.__BuildControlView2()
-            parser.AddParsedSubObject(secondView)
+            parser.AddParsedSubObject(Me.__BuildControlView2())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            "))
             Return ctrl
         End Function
@@ -385,34 +358,21 @@ Namespace ASP
             Dim ctrl As HtmlForm = New HtmlForm()
             form1 = ctrl
             ctrl.ID = "form1"
-            Dim licenseBox As TextBox
-            Dim licenseLabel As Label
-            Dim views As MultiView
-            Dim statusLabel As Label
-            Dim saveButton, cancelButton As Button
-            Dim settingsGrid As GridView
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(9588, 2050, True))
-            licenseBox = Me.__BuildControltxtLicenseKey()
-            parser.AddParsedSubObject(licenseBox)
+            parser.AddParsedSubObject(Me.__BuildControltxtLicenseKey())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                        </td>" & vbCrLf & "                        <td valign=""middle"">" & vbCrLf & "                            "))
-            licenseLabel = Me.__BuildControllblLicenseStatus()
-            parser.AddParsedSubObject(licenseLabel)
+            parser.AddParsedSubObject(Me.__BuildControllblLicenseStatus())
             parser.AddParsedSubObject(New LiteralControl("&nbsp;" & vbCrLf & "                        </td>" & vbCrLf & "                      </tr>" & vbCrLf & "                   </table>" & vbCrLf & vbCrLf & vbCrLf & "            "))
-            views = Me.__BuildControlMultiView1()
-            parser.AddParsedSubObject(views)
+            parser.AddParsedSubObject(Me.__BuildControlMultiView1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "                    <table>" & vbCrLf & "                      <tr>" & vbCrLf & "                        <td>" & vbCrLf & "                            &nbsp;"))
-            statusLabel = Me.__BuildControllblStatus()
-            parser.AddParsedSubObject(statusLabel)
+            parser.AddParsedSubObject(Me.__BuildControllblStatus())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                            <br />" & vbCrLf & "                            "))
-            saveButton = Me.__BuildControlbtnSave()
-            parser.AddParsedSubObject(saveButton)
+            parser.AddParsedSubObject(Me.__BuildControlbtnSave())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                            "))
-            cancelButton = Me.__BuildControlbtnCancel()
-            parser.AddParsedSubObject(cancelButton)
+            parser.AddParsedSubObject(Me.__BuildControlbtnCancel())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(11638, 290, True))
-            settingsGrid = Me.__BuildControlgridAppSettings()
-            parser.AddParsedSubObject(settingsGrid)
+            parser.AddParsedSubObject(Me.__BuildControlgridAppSettings())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    " & vbCrLf & "    </div>" & vbCrLf & "    "))
             Return ctrl
         End Function
@@ -421,15 +381,11 @@ Namespace ASP
             ' Culture is set before any control is built, so values created during construction
             ' use it.
             Me.InitializeCulture()
-            Dim head As HtmlHead
-            Dim form As HtmlForm
             Dim parser As IParserAccessor = page
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"" >" & vbCrLf))
-            head = Me.__BuildControlHead()
-            parser.AddParsedSubObject(head)
+            parser.AddParsedSubObject(Me.__BuildControlHead())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    "))
-            form = Me.__BuildControlform1()
-            parser.AddParsedSubObject(form)
+            parser.AddParsedSubObject(Me.__BuildControlform1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))
         End Sub
 
