@@ -411,7 +411,6 @@ Partial Public Class _Default
             d = 0
             ds2.SelectParameters.Add("sqlsep", "")
             For a = 0 To gridSummary.Rows.Count - 1
-                sqlstr2 = ""
                 sqlstr2 = "select distinct Hardware.ID, Hardware.iMonth, Hardware.iYear" & " " & dispFullCols & " from [Applications] INNER JOIN [Hardware] ON [Applications].[CpuID] = [Hardware].[ID]"
                 If cls1cri <> "" And cls1val <> "" Then
                     sqlstr2 = sqlstr2 & " where " & cls1cri & cls1how1 & "?"
